@@ -1,0 +1,54 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents panel20 As System.Windows.Forms.Panel
+    Friend WithEvents panel21 As System.Windows.Forms.Panel
+    Friend WithEvents panel22 As System.Windows.Forms.Panel
+    Friend WithEvents optDocReport As System.Windows.Forms.RadioButton
+    Friend WithEvents panel23 As System.Windows.Forms.Panel
+    Friend WithEvents btnCancelReport As System.Windows.Forms.Button
+    Friend WithEvents btnOpenReport As System.Windows.Forms.Button
+    Friend WithEvents panel24 As System.Windows.Forms.Panel
+    Friend WithEvents label2 As System.Windows.Forms.Label
+    Friend WithEvents optXlReport As System.Windows.Forms.RadioButton
+    Friend WithEvents tabMain As System.Windows.Forms.TabControl
+    Friend WithEvents tabAllFile As System.Windows.Forms.TabPage
+    Friend WithEvents tabWordFiles As System.Windows.Forms.TabPage
+    Friend WithEvents lstWordFiles As System.Windows.Forms.ListView
+    Friend WithEvents columnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader8 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader9 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents tabExcelFiles As System.Windows.Forms.TabPage
+    Friend WithEvents tabPowerPointFiles As System.Windows.Forms.TabPage
+    Friend WithEvents tabPDFFiles As System.Windows.Forms.TabPage
+    Friend WithEvents lstExcelFiles As System.Windows.Forms.ListView
+    Friend WithEvents columnHeader10 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader11 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader12 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader13 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader14 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader15 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader16 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader17 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader18 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lstPowerPointFiles As System.Windows.Forms.ListView
+    Friend WithEvents columnHeader19 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader20 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader21 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader22 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader23 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader24 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader25 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader26 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader27 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lstPDFFiles As System.Windows.Forms.ListView
+    Friend WithEvents columnHeader37 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader38 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents columnHeader39 As System.Windows.Forms.ColumnHeader
+End Class

@@ -1,0 +1,57 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents panel49 As Panel
+    Friend WithEvents label39 As Label
+    Friend WithEvents panel50 As Panel
+    Friend WithEvents lblLinesOther As Label
+    Friend WithEvents lblCharsSpOther As Label
+    Friend WithEvents lblCharsOther As Label
+    Friend WithEvents lblPagesOther As Label
+    Friend WithEvents label40 As Label
+    Friend WithEvents lblWordsOther As Label
+    Friend WithEvents label41 As Label
+    Friend WithEvents lblAmountOther As Label
+    Friend WithEvents panel51 As Panel
+    Friend WithEvents lblFilesOther As Label
+    Friend WithEvents label42 As Label
+    Friend WithEvents label43 As Label
+    Friend WithEvents panel52 As Panel
+    Friend WithEvents panel53 As Panel
+    Friend WithEvents label44 As Label
+    Friend WithEvents label45 As Label
+    Friend WithEvents panel54 As Panel
+    Friend WithEvents panelExit As Panel
+    Friend WithEvents label46 As Label
+    Friend WithEvents panel1 As Panel
+    Friend WithEvents btnExitCancel As Button
+    Friend WithEvents button12 As Button
+    Friend WithEvents panel55 As Panel
+    Friend WithEvents label47 As Label
+    Friend WithEvents cmdRefreshAmount As Button
+    Friend WithEvents cmdRefreshReport As Button
+    Friend WithEvents tabPublisher As TabPage
+    Friend WithEvents panel56 As Panel
+    Friend WithEvents label48 As Label
+    Friend WithEvents panel57 As Panel
+    Friend WithEvents label49 As Label
+    Friend WithEvents label50 As Label
+    Friend WithEvents label51 As Label
+    Friend WithEvents label52 As Label
+    Friend WithEvents label53 As Label
+    Friend WithEvents label54 As Label
+    Friend WithEvents label55 As Label
+    Friend WithEvents label56 As Label
+    Friend WithEvents panel58 As Panel
+    Friend WithEvents label57 As Label
+    Friend WithEvents label58 As Label
+    Friend WithEvents label59 As Label
+    Friend WithEvents panel59 As Panel
+    Friend WithEvents panel60 As Panel
+    Friend WithEvents label60 As Label
+    Friend WithEvents label61 As Label
+    Friend WithEvents panel61 As Panel
+    Friend WithEvents grpStatsPub As GroupBox
+    Friend WithEvents panel62 As Panel
+    Friend WithEvents label62 As Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents panel63 As Panel
+    Friend WithEvents lblLinesPub As Label
+    Friend WithEvents lblCharsSpPub As Label
+    Friend WithEvents lblCharsPub As Label
+    Friend WithEvents lblPagesPub As Label
+    Friend WithEvents label67 As Label
+    Friend WithEvents lblWordsPub As Label
+    Friend WithEvents label69 As Label
+    Friend WithEvents lblAmountPub As Label
+    Friend WithEvents panel64 As Panel
+    Friend WithEvents lblFilesPub As Label
+    Friend WithEvents label72 As Label
+    Friend WithEvents label73 As Label
+    Friend WithEvents panel65 As Panel
+    Friend WithEvents panel66 As Panel
+    Friend WithEvents label74 As Label
+    Friend WithEvents label75 As Label
+    Friend WithEvents panel67 As Panel
+    Friend WithEvents lstPublisherFiles As ListView
+    Friend WithEvents columnHeader46 As ColumnHeader
+    Friend WithEvents columnHeader47 As ColumnHeader
+    Friend WithEvents columnHeader48 As ColumnHeader
+    Friend WithEvents columnHeader49 As ColumnHeader
+    Friend WithEvents columnHeader50 As ColumnHeader
+    Friend WithEvents columnHeader51 As ColumnHeader
+    Friend WithEvents columnHeader52 As ColumnHeader
+    Friend WithEvents columnHeader53 As ColumnHeader
+    Friend WithEvents columnHeader54 As ColumnHeader
+    Friend WithEvents txtDiscount As DecimalTextBox
+    Friend WithEvents txtTax As DecimalTextBox
+    Friend WithEvents txtRate As DecimalTextBox
+    Friend WithEvents txtLine As DecimalTextBox
+    Friend WithEvents txtPage As DecimalTextBox
+    Friend WithEvents backgroundWorker1 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents myBgWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents tblMain As TableLayoutPanel
+    Friend WithEvents panel72 As Panel
+    Friend WithEvents btnStartCounting As Button
+    Friend WithEvents tableLayoutPanel2 As TableLayoutPanel
+    Friend WithEvents grpButtons As Panel
+    Private WithEvents chkOtherSlides As CheckBox
+    Friend WithEvents panelFileProcessing As Panel
+    Friend WithEvents pb1 As ProgressBar
+    Friend WithEvents label16 As Label
+    Friend WithEvents panel10 As Panel
+    Friend WithEvents lblStatusPro As Label
+    Friend WithEvents cmdStop As Button
+    Friend WithEvents panel68 As Panel
+    Friend WithEvents panel69 As Panel
+    Friend WithEvents panel70 As Panel
+End Class

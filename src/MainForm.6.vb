@@ -1,0 +1,425 @@
+Imports System.IO 'For file/folder operations.
+Imports System.ComponentModel 'For BackgroundWorker. (for multi-threading)
+Imports Automation
+Partial Public Class MainForm
+    Inherits Form
+
+    Private _selectedFiles As String()
+
+    Private Sub AddFileEntries(ByVal list As ListView, ByVal fileName As String, ByVal filePath As String, ByVal imageIndex As Integer)
+        ' Every entry goes into ResultsListView as well as its type list.
+        SetItemFields(ResultsListView, imageIndex, fileName, filePath)
+        ' Read before the row is added, so it is the new row's index. For example, 3 existing rows
+        ' gives index 3.
+        Dim itemIndex As Integer = list.Items.Count
+        SetItemFields(list, imageIndex, fileName, filePath)
+
+        'fill the name column with filepath for later handling
+        SetItemField(list, itemIndex, filePath)
+        'fill the remaining columns
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+        SetItemField(list, itemIndex, StringTable.GetString37())
+    End Sub
+
+    Private Sub LoadFiles()
+        ' Any failing statement is skipped and the loop continues with the next one.
+        On Error Resume Next
+        _cancelRequested = False
+        ' An empty selection gives -1, so the loop does not run.
+        Dim lastIndex As Integer = _selectedFiles.Length - 1
+        If Not Links.IsFullVersion Then
+            If ResultsListView.Items.Count >= 5 Then
+                MsgBox(StringTable.GetString750())
+                _cancelRequested = True
+                Return
+            ElseIf lastIndex > 4 Then
+                ' Free limit of five rows. With 2 rows already present, lastIndex becomes 2,
+                ' giving passes 0 to 2 and a total of 5.
+                lastIndex = 4 - ResultsListView.Items.Count
+            End If
+        End If
+        Dim prefix As String
+        Dim extension As String
+        Dim itemIndex As Integer = 0
+        itemIndex = ResultsListView.Items.Count
+        For i As Integer = 0 To lastIndex
+            'To prevent the user from adding more than 5 items.
+            If Not Links.IsFullVersion Then
+                ' Rechecked on every pass because ResultsListView grows inside the loop. With 3
+                ' rows present and 4 files chosen, lastIndex stays 3, but only two more are added.
+                If ResultsListView.Items.Count >= 5 Then
+                    MsgBox(StringTable.GetString750())
+                    _cancelRequested = True
+                    Exit For
+                End If
+            End If
+
+
+            SetCellValue(VersionLabel, VersionLabel, StringTable.GetString751() + CStr(itemIndex) + StringTable.GetString752())
+            SetCellValue(FileCountBox, FileCountBox, CStr(itemIndex))
+
+            'If the File Adding is stopped, then return from the function completely.
+            If _cancelRequested = True Then Return
+
+            Dim strFilePath As String = _selectedFiles(i)
+            Dim strFilename As String = Path.GetFileName(strFilePath)
+            ' Files whose first two name characters equal GetString753 are skipped and leave
+            ' itemIndex unchanged.
+            prefix = Mid(strFilename, 1, 2)
+            If prefix = StringTable.GetString753() Then
+            Else
+                ' Rows are keyed by full path, so the same file is added only once.
+                If ResultsListView.Items.ContainsKey(strFilePath) Then
+                    'Ignore, coz this file already exists in the added Files List
+                Else
+                    ' Keeps the dot plus two characters, lowercased. ".DOCX" and ".doc" both
+                    ' become ".do".
+                    extension = Mid(Path.GetExtension(strFilePath), 1, 3).ToLower
+                    Select Case extension
+                        Case StringTable.GetString754()
+                            _extensionHandled = True
+                            AddFileEntries(ListView1, strFilename, strFilePath, 0)
+                        Case StringTable.GetString755()
+                            _extensionHandled = True
+                            AddFileEntries(ListView2, strFilename, strFilePath, 1)
+                        Case StringTable.GetString756()
+                            _extensionHandled = True
+                            AddFileEntries(ListView3, strFilename, strFilePath, 2)
+                        Case StringTable.GetString757()
+                            _extensionHandled = True
+                            AddFileEntries(ListView5, strFilename, strFilePath, 6)
+                        Case StringTable.GetString758()
+                            _extensionHandled = True
+                            AddFileEntries(ListView4, strFilename, strFilePath, 4)
+                    End Select
+
+                    If Me._extensionHandled = False Then 'Check if the File type is supported or not
+                        AddFileEntries(UnsupportedListView, strFilename, strFilePath, 3)
+                    Else
+                        ' Reset so the next file starts as unsupported until a case matches.
+                        Me._extensionHandled = False
+                    End If
+
+                    'fill the name column with filepath for later handling
+                    SetItemField(ResultsListView, itemIndex, strFilePath)
+
+                    'fill the remaining columns
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
+                    ' Advances only when a row was added, keeping it aligned with ResultsListView.
+                    itemIndex += 1
+                End If
+
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Members are reached late-bound through CallByName. When the property named by GetString759
+    ''' is true, Me.Invoke runs this method again on the form's thread, and the caller waits for it
+    ''' to finish.
+    ''' </summary>
+    Private Sub SetItemFields(ByVal target As Object, ByVal imageIndex As Integer, ByVal text As String, ByVal key As String)
+
+        'If the Control requires a invoke then it wil use the Invoke method. (from the Form)
+        If CBool(CallByName(target, StringTable.GetString759(), CallType.Get)) Then
+
+            Dim handler = New ItemUpdateHandler(AddressOf SetItemFields)
+            Me.Invoke(handler, New Object() {target, imageIndex, text, key})
+
+        Else 'Dirrect Access (Invoke not required)
+
+            Dim items As Object = CallByName(target, StringTable.GetString760(), CallType.Get)
+            CallByName(items, StringTable.GetString761(), CallType.Method, key, text, imageIndex)
+
+        End If
+    End Sub
+
+    Private Sub SetItemField(ByVal target As Object, ByVal index As Integer, ByVal text As String)
+        'If the Control requires a invoke then it wil use the Invoke method. (from the Form)
+        If CBool(CallByName(target, StringTable.GetString759(), CallType.Get)) Then
+            Dim handler = New ItemTextHandler(AddressOf SetItemField)
+            Me.Invoke(handler, New Object() {target, index, text})
+        Else 'Dirrect Access (Invoke not required)
+            ' index must name an existing row of target.
+            Dim item As Object = CallByName(target, StringTable.GetString760(), CallType.Get, index)
+            Dim subItems As Object = CallByName(item, StringTable.GetString762(), CallType.Get)
+            CallByName(subItems, StringTable.GetString761(), CallType.Method, text)
+        End If
+    End Sub
+
+    Private Sub BrowseFiles()
+        'This function will add all the files selected in the dialog.
+
+        SetButtonsEnabled(False)
+        FileDialog.Filter = StringTable.GetString763()
+        ' Clears the previous selection. A cancelled dialog then yields an empty FileNames array,
+        ' handled below.
+        FileDialog.FileName = Nothing
+        FileDialog.ShowDialog()
+        _selectedFiles = FileDialog.FileNames
+        If _selectedFiles.Length = 0 Then
+            SetButtonsEnabled(True)
+            Return
+        End If
+
+        'Do all the GUI changes to Tinker with the GUI
+        StatusText.Text = StringTable.GetString764()
+        VersionLabel.Text = StringTable.GetString765()
+        StartupPanel.Visible = False
+        OptionsPanel.Left = Me.Width / 2 - 125 : OptionsPanel.Top = Me.Height / 2 - 125 : OptionsPanel.BringToFront() : OptionsPanel.Visible = True
+        ' Lets the progress panel paint before loading starts on this thread.
+        Application.DoEvents()
+        ' Must be matched by EndUpdate on every exit path, or the list stops redrawing.
+        ResultsListView.BeginUpdate()
+
+        If _selectedFiles.Length > 0 Then
+            LoadFiles()
+            _selectedFiles = Nothing
+        End If
+
+
+        FileCountBox.Text = ResultsListView.Items.Count
+        OptionsPanel.Visible = False
+
+        'Tinkering done with the GUI
+        StatusText.Text = StringTable.GetString766()
+        ResultsListView.EndUpdate()
+        SetButtonsEnabled(True)
+        ' Runs only after the buttons are enabled again.
+        If ArchiveCheckBox.Checked Then RunScan()
+    End Sub
+
+    Private Sub BrowseFolder()
+        'This function will add all files in the selected DIR it is asked for, if thats possible.
+        'It will check for the Sub-Dirs too.
+
+        SetButtonsEnabled(False)
+
+        On Error Resume Next
+
+        FolderBrowserDialog2.Description = StringTable.GetString767()
+        ' Reset so a cancelled dialog leaves this value, which the next check treats as no folder
+        ' chosen.
+        FolderBrowserDialog2.SelectedPath = StringTable.GetString37()
+        FolderBrowserDialog2.ShowDialog()
+        GetLabel04.Text = FolderBrowserDialog2.SelectedPath
+
+        If GetLabel04.Text = StringTable.GetString37() Then
+            MsgBox(StringTable.GetString768())
+            SetButtonsEnabled(True)
+            Return
+        Else
+            'On "Include Subfolders" checked
+            If GetEnableCheckBox.Checked Then
+
+                'Do all the GUI changes to Tinker with the GUI
+                ConfirmScanPanel.Top = Me.Height / 2 - 210 : ConfirmScanPanel.Left = Me.Width / 2 - 200
+                ConfirmScanPanel.BringToFront()
+                ConfirmScanPanel.Visible = True
+                ' With subfolders included, nothing is scanned here. ScanFolder waits for the
+                ' confirm button, and the buttons stay disabled until it finishes.
+                Return
+            End If
+        End If
+
+
+        ScanFolder()
+    End Sub
+
+    Private Sub OnConfirmScanClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        'Its the Button1_Click for "Include Subfolders"
+
+        ScanFolder()
+
+    End Sub
+
+    Private Sub ScanFolder()
+
+        ConfirmScanPanel.Visible = False
+
+        'Tinkering done with the GUI
+        StatusText.Text = StringTable.GetString764()
+        VersionLabel.Text = StringTable.GetString765()
+        StartupPanel.Visible = False
+
+        OptionsPanel.Left = Me.Width / 2 - 125 : OptionsPanel.Top = Me.Height / 2 - 125 : OptionsPanel.BringToFront() : OptionsPanel.Visible = True
+        Application.DoEvents()
+
+        ' Clears a stop left by an earlier run. LoadFiles sets it when the free limit is reached.
+        _cancelRequested = False 'Set it back to false.
+        ResultsListView.BeginUpdate()
+
+        If Directory.Exists(GetLabel04.Text) Then
+
+            Dim pattern As String = StringTable.GetString769()
+
+            If Not GetCheckBox03.Checked Then
+                pattern = StringTable.GetString37()
+                If GetCheckBox02.Checked Then
+                    pattern = StringTable.GetString770()
+                End If
+                If GetCheckBox01.Checked Then
+                    pattern += StringTable.GetString771()
+                End If
+                If GetCheckBox04.Checked Then
+                    pattern += StringTable.GetString772()
+                End If
+                If GetCheckBox05.Checked Then
+                    pattern += StringTable.GetString773()
+                End If
+                If GetCheckBox08.Checked Then
+                    pattern += StringTable.GetString774()
+                End If
+                If GetCheckBox07.Checked Then
+                    pattern += StringTable.GetString775()
+                End If
+                If GetCheckBox06.Checked Then
+                    ' This filter replaces every pattern chosen above rather than adding to it.
+                    pattern = StringTable.GetString776() & GetComboBox01.Text
+                End If
+
+                ' If no filter contributed anything, the scan falls back to GetCheckBox03 and its
+                ' pattern.
+                If pattern = StringTable.GetString37() Then GetCheckBox03.Checked = True : pattern = StringTable.GetString769()
+            End If
+
+            Dim searchOption As Integer = 0
+            ' Unless GetRadioButton02 is checked, only the chosen folder itself is read.
+            If Not GetRadioButton02.Checked Then
+
+                ' The worker is awaited with a DoEvents loop rather than a blocking wait. Its list
+                ' updates go through Me.Invoke, which only completes when this thread pumps
+                ' messages, so a plain wait would hang. _selectedFiles is replaced only after
+                ' IsBusy turns false, and RunWorkerAsync is never called while the worker is still
+                ' busy.
+                _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(GetLabel04.Text, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
+                If _selectedFiles.Length > 0 Then
+                    ScanWorker.RunWorkerAsync()
+                    Do Until ScanWorker.IsBusy = False
+                        Application.DoEvents() 'We need to keep the UI responsive while the files are being added.
+                    Loop
+                    _selectedFiles = Nothing
+                End If
+
+                'THE MAIN SEARCHING PART
+            Else
+
+                Dim folders As New List(Of String)
+                Dim folderIndex As Integer = Nothing
+                Dim folderCount As Integer = Nothing
+
+                folders.Add(GetLabel04.Text)
+                folderCount = 1
+                folderIndex = 0
+                ' Breadth-first walk. folders is the queue, folderIndex is the next entry, and
+                ' folderCount tracks folders.Count. For example, a root with two subfolders gives
+                ' folderCount 3 after the first pass, and the loop ends once folderIndex reaches
+                ' 3.
+                Do
+                    'Break the loop if the BGW is cancelled.
+                    If _cancelRequested = True Then Exit Do
+
+                    Dim currentFolder = folders(folderIndex) 'Get the current DIR from the List
+                    'Get Current DIRs Files
+                    Try
+                        _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(currentFolder, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
+                        If _selectedFiles.Length > 0 Then
+                            ScanWorker.RunWorkerAsync()
+                            Do Until ScanWorker.IsBusy = False
+                                Application.DoEvents() 'We need to keep the UI responsive while the files are being added.
+                            Loop
+                            _selectedFiles = Nothing
+                        End If
+                    Finally
+                        ' folderIndex advances even when reading the folder's files throws, so the
+                        ' same entry is not read again.
+                        folderIndex += 1
+                    End Try
+
+
+                    'Break the loop if the BGW is cancelled.
+                    If _cancelRequested = True Then Exit Do
+
+                    'Get Current DIRs Sub-DIRs
+                    Try
+                        ' _selectedFiles briefly holds subfolder paths here. Errors from
+                        ' GetDirectories are swallowed, so an unreadable folder adds no children
+                        ' and the walk goes on.
+                        _selectedFiles = Directory.GetDirectories(currentFolder)
+                        If _selectedFiles.Length > 0 Then
+                            folderCount = folderCount + _selectedFiles.Length
+                            folders.AddRange(_selectedFiles)
+                        End If
+                        _selectedFiles = Nothing
+                    Catch ex As Exception
+                    End Try
+
+
+                    'Break the loop if the BGW is cancelled.
+                    If _cancelRequested = True Then Exit Do
+                Loop While folderIndex < folderCount
+            End If
+        Else 'if mentiond folder doesnt exists.
+            MsgBox(StringTable.GetString778())
+            ' The missing-folder exit ends the update and enables the buttons, the same as the
+            ' normal end.
+            ResultsListView.EndUpdate()
+            SetButtonsEnabled(True)
+            OptionsPanel.Visible = False
+            StatusText.Text = StringTable.GetString465()
+            Return
+        End If
+
+        FileCountBox.Text = ResultsListView.Items.Count
+        OptionsPanel.Visible = False
+
+        'Tinkering done with the GUI
+        StatusText.Text = StringTable.GetString465()
+        ResultsListView.EndUpdate()
+        SetButtonsEnabled(True)
+        ' RunScan is only offered when something was loaded.
+        If ResultsListView.Items.Count = 0 Then
+            MsgBox(StringTable.GetString779())
+        Else
+            If ArchiveCheckBox.Checked Then RunScan()
+        End If
+
+    End Sub
+
+    Private Sub OnLoadWorkerDoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        ' Runs on the worker thread, which is why SetItemFields and SetItemField can take the
+        ' Invoke branch.
+        LoadFiles()
+
+    End Sub
+
+    Private Sub OnModeAClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        DeleteFromSelectedTab()
+    End Sub
+
+    Private Sub OnModeBClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ClearAllLists()
+    End Sub
+
+    Private Sub OnModeCClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        DeleteFromSelectedTab()
+    End Sub
+
+    Private Sub OnModeDClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ClearAllLists()
+    End Sub
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents clmFileName As ColumnHeader
+    Friend WithEvents clmPath As ColumnHeader
+    Friend WithEvents clmWords As ColumnHeader
+    Friend WithEvents clmStatus As ColumnHeader
+    Friend WithEvents clmLine As ColumnHeader
+    Friend WithEvents clmPages As ColumnHeader
+    Friend WithEvents clmChars As ColumnHeader
+    Friend WithEvents statusText As ToolStripStatusLabel
+    Friend WithEvents prgBar As ToolStripProgressBar
+    Friend WithEvents toolStripSplitButton1 As ToolStripSplitButton
+    Friend WithEvents aboutItToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents registerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents helpToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents toolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents lstFiles As ListView
+    Friend WithEvents cmbRatingUnit As ComboBox
+    Friend WithEvents label1 As Label
+    Friend WithEvents cmbLineUnit As ComboBox
+    Friend WithEvents label3 As Label
+    Friend WithEvents cmbPageUnit As ComboBox
+    Friend WithEvents label4 As Label
+    Friend WithEvents lblFilesCap As Label
+    Friend WithEvents lblLinesCap As Label
+    Friend WithEvents lblCharsCap As Label
+    Friend WithEvents lblWordsCap As Label
+    Friend WithEvents lblAmountCap As Label
+    Friend WithEvents lblPagesCap As Label
+    Friend WithEvents label14 As Label
+    Friend WithEvents cmbCurrency As ComboBox
+    Private WithEvents chkPages As CheckBox
+    Private WithEvents chkLine As CheckBox
+    Private WithEvents chkChars As CheckBox
+    Friend WithEvents btnExportReport As Button
+    Private WithEvents chkAmount As CheckBox
+    Friend WithEvents clmAmount As ColumnHeader
+    Friend WithEvents label15 As Label
+    Friend WithEvents panel9 As Panel
+    Friend WithEvents lblMinimize As Label
+    Friend WithEvents lblClose As Label
+    Friend WithEvents openFileDialog1 As OpenFileDialog
+    Friend WithEvents lblAmount As Label
+    Friend WithEvents lblPages As Label
+    Friend WithEvents lblLines As Label
+    Friend WithEvents lblChars As Label
+    Friend WithEvents lblWords As Label
+    Friend WithEvents lblFiles As Label
+    Friend WithEvents panel15 As Panel
+    Friend WithEvents panel14 As Panel
+    Friend WithEvents panel13 As Panel
+    Friend WithEvents panel12 As Panel
+    Friend WithEvents panel11 As Panel
+    Friend WithEvents folderBrowserDialog1 As FolderBrowserDialog
+    Friend WithEvents clmCharsSp As ColumnHeader
+End Class
