@@ -191,7 +191,7 @@ Partial Public Class MainForm
 	End Sub
 
 
-	Private Sub OnCalculateClick(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub OnBeginCalculationClick(ByVal sender As Object, ByVal e As EventArgs)
 		BeginCalculation()
 	End Sub
 
