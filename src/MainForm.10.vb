@@ -1,7 +1,6 @@
 Partial Public Class MainForm
     Inherits Form
 
-    Dim LineCount As Double
 
     Private Sub CountDocument()
         Dim document = Nothing
@@ -26,7 +25,7 @@ Partial Public Class MainForm
             Next
             ' These sources are counted only when the checkbox is ticked. Each has its own Try, so
             ' one that is missing or fails does not skip the others.
-            If VerifyCheckBox().Checked Then
+            If chkOtherSlides.Checked Then
                 Try
                     AddContent(CallByName(document, Automation.StringTable.GetString893(), CallType.Get))
                 Catch ex As Exception
@@ -60,7 +59,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             ' Needs _selectedItem to be the current file's row. Sub-item 4 receives the message,
             ' and _hasError marks the failure.
-            SetCellValue(ResultsListView, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             Me._hasError = True
         End Try
 
@@ -84,7 +83,7 @@ Partial Public Class MainForm
                         PartsCost += CallByName(CallByName(CallByName(cell, Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString155(), CallType.Get), Automation.StringTable.GetString821(), CallType.Get)
                         ' Counts the text's length after the Replace, not its raw length.
                         SuppliesCost += Len(Replace(CallByName(CallByName(cell, Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString855(), CallType.Get), Automation.StringTable.GetString856(), Automation.StringTable.GetString37()))
-                        LineCount += CallByName(CallByName(CallByName(cell, Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString182(), CallType.Get), Automation.StringTable.GetString821(), CallType.Get)
+                        MiscCost += CallByName(CallByName(CallByName(cell, Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString182(), CallType.Get), Automation.StringTable.GetString821(), CallType.Get)
                         ' The cell reference is dropped on every pass rather than kept until the
                         ' loop ends.
                         cell = Nothing
@@ -96,7 +95,7 @@ Partial Public Class MainForm
                 If CallByName(CallByName(CallByName(item, Automation.StringTable.GetString848(), CallType.Get, itemIndex), Automation.StringTable.GetString849(), CallType.Get), Automation.StringTable.GetString850(), CallType.Get) Then
                     PartsCost += CallByName(CallByName(CallByName(CallByName(CallByName(item, Automation.StringTable.GetString848(), CallType.Get, itemIndex), Automation.StringTable.GetString849(), CallType.Get), Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString155(), CallType.Get), Automation.StringTable.GetString821(), CallType.Get)
                     SuppliesCost += Len(Replace(CallByName(CallByName(CallByName(CallByName(item, Automation.StringTable.GetString848(), CallType.Get, itemIndex), Automation.StringTable.GetString849(), CallType.Get), Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString855(), CallType.Get), Automation.StringTable.GetString856(), Automation.StringTable.GetString37()))
-                    LineCount += CallByName(CallByName(CallByName(CallByName(CallByName(item, Automation.StringTable.GetString848(), CallType.Get, itemIndex), Automation.StringTable.GetString849(), CallType.Get), Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString182(), CallType.Get), Automation.StringTable.GetString821(), CallType.Get)
+                    MiscCost += CallByName(CallByName(CallByName(CallByName(CallByName(item, Automation.StringTable.GetString848(), CallType.Get, itemIndex), Automation.StringTable.GetString849(), CallType.Get), Automation.StringTable.GetString851(), CallType.Get), Automation.StringTable.GetString182(), CallType.Get), Automation.StringTable.GetString821(), CallType.Get)
                 End If
             End If
         Next

@@ -45,7 +45,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             ' Errors go to column 4 of the selected row. _hasError is set so the caller can tell
             ' the file failed.
-            SetCellValue(ResultsListView, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             _hasError = True
         End Try
     End Sub
@@ -88,27 +88,27 @@ Partial Public Class MainForm
             ComputeRates()
             ProcessRates(StringTable.GetString758())
         Catch ex As Exception
-            SetCellValue(ResultsListView, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             _hasError = True
         End Try
     End Sub
 
     Private Sub RecalculateRow(ByVal item As Windows.Forms.ListViewItem)
-        Dim mode As String = GetText(FirstComboBox)
+        Dim mode As String = GetText(cmbRatingUnit)
         Try
             Select Case mode
                 Case StringTable.GetString155()
                     ' Each mode multiplies one count column by the rate text and writes the result
                     ' to column 7. Non-numeric text throws and shows a message box.
-                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(2).Text * UserTextBox.Text)
+                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(2).Text * txtRate.Text)
                 Case StringTable.GetString182()
-                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(6).Text * UserTextBox.Text)
+                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(6).Text * txtRate.Text)
                 Case StringTable.GetString183()
-                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(8).Text * UserTextBox.Text)
+                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(8).Text * txtRate.Text)
                 Case StringTable.GetString156()
-                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(3).Text * UserTextBox.Text)
+                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(3).Text * txtRate.Text)
                 Case StringTable.GetString158()
-                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(5).Text * UserTextBox.Text)
+                    SetCellValue(item.ListView, item.SubItems(7), item.SubItems(5).Text * txtRate.Text)
             End Select
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -116,21 +116,21 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub UpdateTotalColumn(ByVal listView As Windows.Forms.ListView, ByVal key As String)
-        Dim mode As String = GetText(FirstComboBox)
+        Dim mode As String = GetText(cmbRatingUnit)
         Try
             ' The mode order must match RecalculateRow, with each field lining up with its column
             ' there: PartsCost→2, SuppliesCost→6, MiscCost→8, LaborCost→3, TravelCost→5.
             Select Case mode
                 Case StringTable.GetString155()
-                    SetSubItemValue(listView, key, 7, CStr(PartsCost * UserTextBox.Text))
+                    SetSubItemValue(listView, key, 7, CStr(PartsCost * txtRate.Text))
                 Case StringTable.GetString182()
-                    SetSubItemValue(listView, key, 7, CStr(SuppliesCost * UserTextBox.Text))
+                    SetSubItemValue(listView, key, 7, CStr(SuppliesCost * txtRate.Text))
                 Case StringTable.GetString183()
-                    SetSubItemValue(listView, key, 7, CStr(MiscCost * UserTextBox.Text))
+                    SetSubItemValue(listView, key, 7, CStr(MiscCost * txtRate.Text))
                 Case StringTable.GetString156()
-                    SetSubItemValue(listView, key, 7, CStr(LaborCost * UserTextBox.Text))
+                    SetSubItemValue(listView, key, 7, CStr(LaborCost * txtRate.Text))
                 Case StringTable.GetString158()
-                    SetSubItemValue(listView, key, 7, CStr(TravelCost * UserTextBox.Text))
+                    SetSubItemValue(listView, key, 7, CStr(TravelCost * txtRate.Text))
             End Select
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -16,34 +16,34 @@ Partial Public Class MainForm
     ''' brought to the front.
     ''' </summary>
     Private Sub ShowTabPanel()
-        Select Case TabControl1.SelectedTab.Text
+        Select Case tabMain.SelectedTab.Text
             Case StringTable.GetString498()
-                GetTenthLabel.Text = Me.FirstTypeListView.Items.Count
-                GetGroupBox.BringToFront()
-                GetGroupBox.Visible = True
+                lblFilesDoc.Text = Me.lstWordFiles.Items.Count
+                grpStatsDoc.BringToFront()
+                grpStatsDoc.Visible = True
             Case StringTable.GetString501()
-                SecondTypeCountLabel.Text = Me.ListView2.Items.Count
-                GetSecondGroupBox.BringToFront()
-                GetSecondGroupBox.Visible = True
+                lblFilesXls.Text = Me.lstExcelFiles.Items.Count
+                grpStatsXls.BringToFront()
+                grpStatsXls.Visible = True
             Case StringTable.GetString504()
-                ThirdTypeCountLabel.Text = Me.ListView3.Items.Count
-                ThirdTypeGroup.BringToFront()
-                ThirdTypeGroup.Visible = True
+                lblFilesPpt.Text = Me.lstPowerPointFiles.Items.Count
+                grpStatsPpt.BringToFront()
+                grpStatsPpt.Visible = True
             Case StringTable.GetString507()
-                FourthTypeCountLabel.Text = Me.FourthTypeListView.Items.Count
-                FourthTypeGroup.BringToFront()
-                FourthTypeGroup.Visible = True
+                lblFilesPub.Text = Me.lstPublisherFiles.Items.Count
+                grpStatsPub.BringToFront()
+                grpStatsPub.Visible = True
             Case StringTable.GetString510()
-                FifthTypeCountLabel.Text = Me.ListView4.Items.Count
-                FifthTypeGroup.BringToFront()
-                FifthTypeGroup.Visible = True
+                lblFilesPdf.Text = Me.lstPDFFiles.Items.Count
+                grpStatsPdf.BringToFront()
+                grpStatsPdf.Visible = True
             Case StringTable.GetString513()
-                SixthTypeCountLabel.Text = Me.SixthTypeListView.Items.Count
-                SixthTypeGroup.BringToFront()
-                SixthTypeGroup.Visible = True
+                lblFilesOther.Text = Me.lstOtherFiles.Items.Count
+                grpStatsOther.BringToFront()
+                grpStatsOther.Visible = True
             Case StringTable.GetString478()
-                DetailsGroup.BringToFront()
-                DetailsGroup.Visible = True
+                grpStats.BringToFront()
+                grpStats.Visible = True
         End Select
     End Sub
 
@@ -54,15 +54,15 @@ Partial Public Class MainForm
     ''' are checked.
     ''' </summary>
     Private Sub UpdateTabCheckStates(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        GetCheckBox09.Text = TabControl1.SelectedTab.Text & StringTable.GetString969()
-        CheckBox11.Text = TabControl1.SelectedTab.Text & StringTable.GetString969()
+        chkActiveListStats.Text = tabMain.SelectedTab.Text & StringTable.GetString969()
+        chkActiveListReport.Text = tabMain.SelectedTab.Text & StringTable.GetString969()
 
-        If TabControl1.SelectedTab.Text <> StringTable.GetString478() Then
-            GetCheckBox09.Checked = True
-            CheckBox11.Checked = True
+        If tabMain.SelectedTab.Text <> StringTable.GetString478() Then
+            chkActiveListStats.Checked = True
+            chkActiveListReport.Checked = True
         Else
-            CheckBox12.Checked = True
-            GetCheckBox10.Checked = True
+            chkAllFilesReport.Checked = True
+            chkAllFilesStats.Checked = True
         End If
 
         ShowTabPanel()
@@ -70,56 +70,56 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub MirrorNinthToTenthCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If GetCheckBox09.Checked Then
-            GetCheckBox10.Checked = False
+        If chkActiveListStats.Checked Then
+            chkAllFilesStats.Checked = False
         Else
-            GetCheckBox10.Checked = True
+            chkAllFilesStats.Checked = True
         End If
     End Sub
 
 
     ''' <summary>
-    ''' Together with MirrorNinthToTenthCheck, this keeps GetCheckBox09 and GetCheckBox10 opposite.
+    ''' Together with MirrorNinthToTenthCheck, this keeps chkActiveListStats and chkAllFilesStats opposite.
     ''' Setting Checked to its current value raises no CheckedChanged, which ends the
-    ''' back-and-forth. Checking GetCheckBox10 also returns TabControl1 to its first tab.
+    ''' back-and-forth. Checking chkAllFilesStats also returns tabMain to its first tab.
     ''' </summary>
     Private Sub ResetTabWhenTenthChecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If GetCheckBox10.Checked Then
-            GetCheckBox09.Checked = False
+        If chkAllFilesStats.Checked Then
+            chkActiveListStats.Checked = False
 
-            TabControl1.SelectedIndex = 0
+            tabMain.SelectedIndex = 0
 
         Else
-            GetCheckBox09.Checked = True
+            chkActiveListStats.Checked = True
         End If
     End Sub
 
     Private Sub MirrorThirdToFourthCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If CheckBox11.Checked Then
-            CheckBox12.Checked = False
+        If chkActiveListReport.Checked Then
+            chkAllFilesReport.Checked = False
         Else
-            CheckBox12.Checked = True
+            chkAllFilesReport.Checked = True
         End If
     End Sub
 
     ''' <summary>
-    ''' Same pairing for CheckBox11 and CheckBox12. Checking CheckBox12 also returns to the first
+    ''' Same pairing for chkActiveListReport and chkAllFilesReport. Checking chkAllFilesReport also returns to the first
     ''' tab.
     ''' </summary>
     Private Sub ResetTabWhenFourthUnchecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If CheckBox12.Checked Then
-            CheckBox11.Checked = False
-            TabControl1.SelectedIndex = 0
+        If chkAllFilesReport.Checked Then
+            chkActiveListReport.Checked = False
+            tabMain.SelectedIndex = 0
 
         Else
-            CheckBox11.Checked = True
+            chkActiveListReport.Checked = True
         End If
     End Sub
 
 
     ''' <summary>
     ''' Recomputes the two price columns from a count column and a rate. Example: column 6 = 2750
-    ''' with ServerTextBox = 55 gives column 3 = "50.00". Rows that read StringTable.GetString37()
+    ''' with txtLine = 55 gives column 3 = "50.00". Rows that read StringTable.GetString37()
     ''' in a price column are left out of both the recompute and that column's total. Both labels
     ''' are reset to 0 first, so an empty list shows 0.
     ''' </summary>
@@ -134,14 +134,14 @@ Partial Public Class MainForm
 
             If item.SubItems(3).Text <> StringTable.GetString37() Then
 
-                If SecondComboBox.Text = StringTable.GetString182() Then
+                If cmbLineUnit.Text = StringTable.GetString182() Then
                     ' The value has two decimals and no digit grouping, so the total line below
                     ' can parse it back with CDbl.
-                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(CType(ServerTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
-                ElseIf SecondComboBox.Text = StringTable.GetString161() Then
-                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(CType(ServerTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
-                ElseIf SecondComboBox.Text = StringTable.GetString155() Then
-                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(CType(ServerTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(CType(txtLine, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                ElseIf cmbLineUnit.Text = StringTable.GetString161() Then
+                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(CType(txtLine, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                ElseIf cmbLineUnit.Text = StringTable.GetString155() Then
+                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(CType(txtLine, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 End If
 
                 txt.Text = CDbl(txt.Text) + CDbl(item.SubItems(3).Text)
@@ -149,16 +149,16 @@ Partial Public Class MainForm
 
             If item.SubItems(5).Text <> StringTable.GetString37() Then
 
-                If ThirdComboBox.Text = StringTable.GetString182() Then
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(CType(PortTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
-                ElseIf ThirdComboBox.Text = StringTable.GetString161() Then
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(CType(PortTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
-                ElseIf ThirdComboBox.Text = StringTable.GetString155() Then
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(CType(PortTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
-                ElseIf ThirdComboBox.Text = StringTable.GetString187() Then
+                If cmbPageUnit.Text = StringTable.GetString182() Then
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                ElseIf cmbPageUnit.Text = StringTable.GetString161() Then
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                ElseIf cmbPageUnit.Text = StringTable.GetString155() Then
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                ElseIf cmbPageUnit.Text = StringTable.GetString187() Then
                     ' This option divides column 3 as just recomputed above in the same pass. The
                     ' column 3 step must stay before this block.
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(3).Text) / CDbl(CType(PortTextBox, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(3).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 End If
 
                 txt2.Text = CDbl(txt2.Text) + CDbl(item.SubItems(5).Text)
@@ -187,27 +187,27 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RecalculateAllTotals(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        SumSubItemSeven(ResultsListView, FourteenthLabel)
-        SumSubItemSeven(FirstTypeListView, GetNinthLabel)
-        SumSubItemSeven(ListView2, SecondTypeTotalLabel)
-        SumSubItemSeven(ListView3, ThirdTypeTotalLabel)
-        SumSubItemSeven(ListView4, FifthTypeTotalLabel)
-        SumSubItemSeven(SixthTypeListView, SixthTypeTotalLabel)
-        SumSubItemSeven(FourthTypeListView, TargetLabel)
+        SumSubItemSeven(lstFiles, lblAmount)
+        SumSubItemSeven(lstWordFiles, lblAmountDoc)
+        SumSubItemSeven(lstExcelFiles, lblAmountXls)
+        SumSubItemSeven(lstPowerPointFiles, lblAmountPpt)
+        SumSubItemSeven(lstPDFFiles, lblAmountPdf)
+        SumSubItemSeven(lstOtherFiles, lblAmountOther)
+        SumSubItemSeven(lstPublisherFiles, lblAmountPub)
 
 
     End Sub
     Private Sub RecalculateAllPrices(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        SumPriceColumns(ResultsListView, SixteenthLabel, FifteenthLabel)
-        SumPriceColumns(FirstTypeListView, GetSecondLabel, GetFifthLabel)
-        SumPriceColumns(ListView2, GetSixteenthLabel, GetNineteenthLabel)
-        SumPriceColumns(ListView3, ThirdTypePriceLabel, ThirdTypeSecondPriceLabel)
-        SumPriceColumns(ListView4, FifthTypePriceLabel, FifthTypeSecondPriceLabel)
-        SumPriceColumns(SixthTypeListView, SixthTypePriceLabel, SixthTypeSecondPriceLabel)
-        SumPriceColumns(FourthTypeListView, TitleLabel, SpeedLabel)
+        SumPriceColumns(lstFiles, lblLines, lblPages)
+        SumPriceColumns(lstWordFiles, lblLinesDoc, lblPagesDoc)
+        SumPriceColumns(lstExcelFiles, lblLinesXls, lblPagesXls)
+        SumPriceColumns(lstPowerPointFiles, lblLinesPpt, lblPagesPpt)
+        SumPriceColumns(lstPDFFiles, lblLinesPdf, lblPagesPdf)
+        SumPriceColumns(lstOtherFiles, lblLinesOther, lblPagesOther)
+        SumPriceColumns(lstPublisherFiles, lblLinesPub, lblPagesPub)
     End Sub
     Private Sub OnColumnClickRecalc(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
-        SortListByColumn(e, FirstTypeListView)
+        SortListByColumn(e, lstWordFiles)
 
     End Sub
 
@@ -230,14 +230,14 @@ Partial Public Class MainForm
 
     Public Sub ShowBusyOverlay()
         On Error Resume Next
-        ' Everything after Then on this single line is conditional, so MainContentPanel is
-        ' disabled only when GetActionPanel was visible.
-        If GetActionPanel.Visible Then GetActionPanel.Visible = False : MainContentPanel.Enabled = False
+        ' Everything after Then on this single line is conditional, so tblMain is
+        ' disabled only when grpStatsPopup was visible.
+        If grpStatsPopup.Visible Then grpStatsPopup.Visible = False : tblMain.Enabled = False
         ' Puts the panel 125 pixels left of and above the form's centre point.
-        BusyPanel.Left = (Me.Width / 2) - 125
-        BusyPanel.Top = (Me.Height / 2) - 125
-        BusyPanel.BringToFront()
-        BusyPanel.Visible = True
+        panelExit.Left = (Me.Width / 2) - 125
+        panelExit.Top = (Me.Height / 2) - 125
+        panelExit.BringToFront()
+        panelExit.Visible = True
         ReleaseComObjects()
     End Sub
 
@@ -248,12 +248,12 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OpenSelectedItemLink(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         On Error Resume Next
-        System.Diagnostics.Process.Start(ResultsListView.Items.Item(ResultsListView.SelectedIndices.Item(0)).SubItems(1).Text)
+        System.Diagnostics.Process.Start(lstFiles.Items.Item(lstFiles.SelectedIndices.Item(0)).SubItems(1).Text)
     End Sub
 
 
     Private Sub SelectSecondTab(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        OptionTabs.SelectedIndex = 1
+        tabControl1.SelectedIndex = 1
     End Sub
 
     Private Sub HandleStopClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -261,21 +261,21 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SelectSecondTabAlt(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        OptionTabs.SelectedIndex = 1
+        tabControl1.SelectedIndex = 1
     End Sub
 
     Private Sub SelectFirstTab(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        OptionTabs.SelectedIndex = 0
+        tabControl1.SelectedIndex = 0
     End Sub
 
     Private Sub HidePanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        InfoOverlayPanel.Visible = False : MainContentPanel.Enabled = True
+        grpStatsPopup.Visible = False : tblMain.Enabled = True
     End Sub
     Private Sub HideSecondPanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        GetPanel12.Visible = False : MainContentPanel.Enabled = True
+        panelStats.Visible = False : tblMain.Enabled = True
     End Sub
     Private Sub HideOverlayAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        BusyPanel.Visible = False : MainContentPanel.Enabled = True
+        panelExit.Visible = False : tblMain.Enabled = True
     End Sub
 
 
@@ -312,7 +312,7 @@ Partial Public Class MainForm
     Private Sub KillCurrentProcess(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
 
-            MainContentPanel.Enabled = True
+            tblMain.Enabled = True
             System.Diagnostics.Process.GetCurrentProcess.Kill()
         Catch ex As Exception
 
@@ -325,11 +325,11 @@ Partial Public Class MainForm
     ''' Empty numeric fields are refilled with 0, so later code never reads an empty string.
     ''' </summary>
     Private Sub DefaultEmptyToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If PathTextBox.TextLength = 0 Then PathTextBox.Text = CStr(0)
+        If txtFinalTax.TextLength = 0 Then txtFinalTax.Text = CStr(0)
     End Sub
 
     Private Sub DefaultSecondEmptyToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If FilterTextBox.TextLength = 0 Then FilterTextBox.Text = CStr(0)
+        If txtFinalDiscount.TextLength = 0 Then txtFinalDiscount.Text = CStr(0)
     End Sub
 
     Private Sub HandleGiveFeedback(ByVal sender As Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs) Handles Me.GiveFeedback
@@ -342,29 +342,29 @@ Partial Public Class MainForm
     ''' compare.
     ''' </summary>
     Private Sub ResetAllSelections(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        GetComboBox01.SelectedIndex = 0 : FirstComboBox.SelectedIndex = 0 : ThirdComboBox.SelectedIndex = 0 : SecondComboBox.SelectedIndex = 0
+        cmbLoadOnly.SelectedIndex = 0 : cmbRatingUnit.SelectedIndex = 0 : cmbPageUnit.SelectedIndex = 0 : cmbLineUnit.SelectedIndex = 0
     End Sub
 
     Private Sub ShowHelpWindow(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        AppState.Forms.HelpWindow.Show()
+        My.Forms.HelpWindow.Show()
     End Sub
 
     Private Sub DefaultFirstField(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If UserTextBox.TextLength = 0 Then UserTextBox.Text = StringTable.GetString265()
+        If txtRate.TextLength = 0 Then txtRate.Text = StringTable.GetString265()
     End Sub
 
     ''' <summary>
     ''' Refills an empty rate with 55. This field is the divisor for price column 3.
     ''' </summary>
     Private Sub DefaultFieldTo55(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If ServerTextBox.TextLength = 0 Then ServerTextBox.Text = CStr(55)
+        If txtLine.TextLength = 0 Then txtLine.Text = CStr(55)
     End Sub
 
     ''' <summary>
     ''' Refills an empty rate with 1024. This field is the divisor for price column 5.
     ''' </summary>
     Private Sub DefaultFieldTo1024(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If PortTextBox.TextLength = 0 Then PortTextBox.Text = CStr(1024)
+        If txtPage.TextLength = 0 Then txtPage.Text = CStr(1024)
     End Sub
 
     Private Sub HandleStopRequest(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -443,7 +443,7 @@ Partial Public Class MainForm
 
 
     Private Sub ConfirmSaveChoice(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        VersionLabel.Text = StringTable.GetString972()
+        lblStatusPro.Text = StringTable.GetString972()
 
         Dim AnswerBox As MsgBoxResult
 
@@ -460,100 +460,100 @@ Partial Public Class MainForm
         End If
     End Sub
     Private Sub HideDialogAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        DialogPanel.Visible = False
+        panelSearchDir.Visible = False
         SetButtonsEnabled(True)
 
 
     End Sub
 
     Private Sub OnFirstCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        UncheckOtherBoxes(GetCheckBox02)
+        UncheckOtherBoxes(chkWordFiles)
 
     End Sub
 
     ''' <summary>
-    ''' Checking any other option clears GetCheckBox03 and GetCheckBox06. The other options may stay
+    ''' Checking any other option clears chkAllFilesSerOn and chkLoadOnly. The other options may stay
     ''' checked together.
     ''' </summary>
     Public Sub UncheckOtherBoxes(ByVal chk As CheckBox)
         If chk.Checked Then
-            GetCheckBox03.Checked = False
+            chkAllFilesSerOn.Checked = False
 
-            GetCheckBox06.Checked = False
+            chkLoadOnly.Checked = False
 
         End If
 
     End Sub
     Private Sub OnSecondCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        UncheckOtherBoxes(GetCheckBox01)
+        UncheckOtherBoxes(chkExcelFiles)
 
     End Sub
 
     Private Sub OnThirdCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        UncheckOtherBoxes(GetCheckBox04)
+        UncheckOtherBoxes(chkPowerpointFiles)
 
     End Sub
 
     Private Sub OnFourthCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        UncheckOtherBoxes(GetCheckBox05)
+        UncheckOtherBoxes(chkTextFiles)
 
     End Sub
 
     Private Sub OnFifthCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        UncheckOtherBoxes(GetCheckBox08)
+        UncheckOtherBoxes(chkPDFFiles)
 
     End Sub
 
     Private Sub OnSixthCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        UncheckOtherBoxes(GetCheckBox07)
+        UncheckOtherBoxes(chkPublisherFiles)
 
     End Sub
 
     ''' <summary>
-    ''' GetCheckBox06 excludes every other option, and GetComboBox01 is enabled only while it is
+    ''' chkLoadOnly excludes every other option, and cmbLoadOnly is enabled only while it is
     ''' checked.
     ''' </summary>
     Private Sub EnableComboWhenChecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If GetCheckBox06.Checked Then
+        If chkLoadOnly.Checked Then
 
-            GetCheckBox03.Checked = False
+            chkAllFilesSerOn.Checked = False
 
-            GetCheckBox02.Checked = False
-            GetCheckBox01.Checked = False
-            GetCheckBox04.Checked = False
-            GetCheckBox08.Checked = False
-            GetCheckBox07.Checked = False
-            GetCheckBox05.Checked = False
+            chkWordFiles.Checked = False
+            chkExcelFiles.Checked = False
+            chkPowerpointFiles.Checked = False
+            chkPDFFiles.Checked = False
+            chkPublisherFiles.Checked = False
+            chkTextFiles.Checked = False
 
-            GetComboBox01.Enabled = True
+            cmbLoadOnly.Enabled = True
 
         Else
-            GetComboBox01.Enabled = False
+            cmbLoadOnly.Enabled = False
         End If
 
     End Sub
 
     ''' <summary>
-    ''' GetCheckBox03 excludes every other option, the same as GetCheckBox06, but it leaves
-    ''' GetComboBox01 as it is.
+    ''' chkAllFilesSerOn excludes every other option, the same as chkLoadOnly, but it leaves
+    ''' cmbLoadOnly as it is.
     ''' </summary>
     Private Sub ClearOthersWhenChecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If GetCheckBox03.Checked Then
-            GetCheckBox06.Checked = False
-            GetCheckBox02.Checked = False
-            GetCheckBox01.Checked = False
-            GetCheckBox04.Checked = False
-            GetCheckBox08.Checked = False
-            GetCheckBox07.Checked = False
-            GetCheckBox05.Checked = False
+        If chkAllFilesSerOn.Checked Then
+            chkLoadOnly.Checked = False
+            chkWordFiles.Checked = False
+            chkExcelFiles.Checked = False
+            chkPowerpointFiles.Checked = False
+            chkPDFFiles.Checked = False
+            chkPublisherFiles.Checked = False
+            chkTextFiles.Checked = False
 
         End If
 
     End Sub
 
     Private Sub HideDialogAndBrowse(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        DialogPanel.Visible = False
+        panelSearchDir.Visible = False
 
 
         BrowseFolder()
@@ -561,31 +561,31 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub DefaultCountToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If GetEmailTextBox.TextLength = 0 Then GetEmailTextBox.Text = CStr(0)
+        If txtTax.TextLength = 0 Then txtTax.Text = CStr(0)
     End Sub
 
     ''' <summary>
-    ''' GetEmailTextBox and PathTextBox copy each other's text in both directions, and so do
-    ''' GetNameTextBox and FilterTextBox.
+    ''' txtTax and txtFinalTax copy each other's text in both directions, and so do
+    ''' txtDiscount and txtFinalDiscount.
     ''' </summary>
     Private Sub CopyFirstToSecondText(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        PathTextBox.Text = GetEmailTextBox.Text
+        txtFinalTax.Text = txtTax.Text
     End Sub
 
     Private Sub DefaultSecondCountToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If GetNameTextBox.TextLength = 0 Then GetNameTextBox.Text = CStr(0)
+        If txtDiscount.TextLength = 0 Then txtDiscount.Text = CStr(0)
     End Sub
 
     Private Sub CopySecondTextBack(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        FilterTextBox.Text = GetNameTextBox.Text
+        txtFinalDiscount.Text = txtDiscount.Text
     End Sub
 
     Private Sub CopyBackToFirst(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        GetEmailTextBox.Text = PathTextBox.Text
+        txtTax.Text = txtFinalTax.Text
     End Sub
 
     Private Sub CopyBackToSecond(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        GetNameTextBox.Text = FilterTextBox.Text
+        txtDiscount.Text = txtFinalDiscount.Text
 
     End Sub
 
@@ -595,8 +595,8 @@ Partial Public Class MainForm
     ''' </summary>
     Public Sub ResizeColumns()
         On Error Resume Next
-        ResultsListView.Columns(0).Width = (Me.Width * 32) / 100
-        ResultsListView.Columns(4).Width = (Me.Width * 8) / 100
+        lstFiles.Columns(0).Width = (Me.Width * 32) / 100
+        lstFiles.Columns(4).Width = (Me.Width * 8) / 100
     End Sub
 
     Private Sub OnFormResize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize

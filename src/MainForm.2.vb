@@ -63,8 +63,8 @@ Partial Public Class MainForm
 #Region "Word Options"
 
     ''' <summary>
-    ''' The spreadsheet set has no Amount or Files label, and its character label is lblCharsXls
-    ''' rather than lblCharactersXls.
+    ''' The spreadsheet set ends with lblAmountXls and lblFilesXls, and its character label is
+    ''' lblCharsXls rather than lblCharactersXls.
     ''' </summary>
     Friend WithEvents grpStatsXls As System.Windows.Forms.GroupBox
     Friend WithEvents panel31 As System.Windows.Forms.Panel
@@ -77,6 +77,8 @@ Partial Public Class MainForm
     Friend WithEvents label9 As System.Windows.Forms.Label
     Friend WithEvents lblWordsXls As System.Windows.Forms.Label
     Friend WithEvents label10 As System.Windows.Forms.Label
+    Friend WithEvents lblAmountXls As System.Windows.Forms.Label
+    Friend WithEvents lblFilesXls As System.Windows.Forms.Label
 #End Region
 
 #End Region

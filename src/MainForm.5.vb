@@ -55,20 +55,20 @@ Partial Class MainForm
 
     ''' <summary>
     ''' Each mode handler takes the same two steps, choosing files or a folder first and then
-    ''' setting VersionLabel.
+    ''' setting lblStatusPro.
     ''' </summary>
     Private Sub OnFirstModeClick(sender As Object, e As EventArgs)
         BrowseFiles()
         ' Set only after BrowseFiles returns, so this text replaces anything the browse step wrote
-        ' to VersionLabel.
-        VersionLabel.Text = Automation.StringTable.GetString37()
+        ' to lblStatusPro.
+        lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub
 
     Private Sub OnSecondModeClick(sender As Object, e As EventArgs)
         BrowseFolder()
         ' Set only after BrowseFolder returns, so this text replaces anything the browse step
-        ' wrote to VersionLabel.
-        VersionLabel.Text = Automation.StringTable.GetString37()
+        ' wrote to lblStatusPro.
+        lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub
 
     ''' <summary>
@@ -77,11 +77,11 @@ Partial Class MainForm
     ''' </summary>
     Private Sub OnFirstModeChanged(sender As Object, e As EventArgs)
         BrowseFiles()
-        VersionLabel.Text = Automation.StringTable.GetString37()
+        lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub
 
     Private Sub OnSecondModeChanged(sender As Object, e As EventArgs)
         BrowseFolder()
-        VersionLabel.Text = Automation.StringTable.GetString37()
+        lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub
 End Class

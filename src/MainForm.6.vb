@@ -7,8 +7,8 @@ Partial Public Class MainForm
     Private _selectedFiles As String()
 
     Private Sub AddFileEntries(ByVal list As ListView, ByVal fileName As String, ByVal filePath As String, ByVal imageIndex As Integer)
-        ' Every entry goes into ResultsListView as well as its type list.
-        SetItemFields(ResultsListView, imageIndex, fileName, filePath)
+        ' Every entry goes into lstFiles as well as its type list.
+        SetItemFields(lstFiles, imageIndex, fileName, filePath)
         ' Read before the row is added, so it is the new row's index. For example, 3 existing rows
         ' gives index 3.
         Dim itemIndex As Integer = list.Items.Count
@@ -34,26 +34,26 @@ Partial Public Class MainForm
         ' An empty selection gives -1, so the loop does not run.
         Dim lastIndex As Integer = _selectedFiles.Length - 1
         If Not Links.IsFullVersion Then
-            If ResultsListView.Items.Count >= 5 Then
+            If lstFiles.Items.Count >= 5 Then
                 MsgBox(StringTable.GetString750())
                 _cancelRequested = True
                 Return
             ElseIf lastIndex > 4 Then
                 ' Free limit of five rows. With 2 rows already present, lastIndex becomes 2,
                 ' giving passes 0 to 2 and a total of 5.
-                lastIndex = 4 - ResultsListView.Items.Count
+                lastIndex = 4 - lstFiles.Items.Count
             End If
         End If
         Dim prefix As String
         Dim extension As String
         Dim itemIndex As Integer = 0
-        itemIndex = ResultsListView.Items.Count
+        itemIndex = lstFiles.Items.Count
         For i As Integer = 0 To lastIndex
             'To prevent the user from adding more than 5 items.
             If Not Links.IsFullVersion Then
-                ' Rechecked on every pass because ResultsListView grows inside the loop. With 3
+                ' Rechecked on every pass because lstFiles grows inside the loop. With 3
                 ' rows present and 4 files chosen, lastIndex stays 3, but only two more are added.
-                If ResultsListView.Items.Count >= 5 Then
+                If lstFiles.Items.Count >= 5 Then
                     MsgBox(StringTable.GetString750())
                     _cancelRequested = True
                     Exit For
@@ -61,8 +61,8 @@ Partial Public Class MainForm
             End If
 
 
-            SetCellValue(VersionLabel, VersionLabel, StringTable.GetString751() + CStr(itemIndex) + StringTable.GetString752())
-            SetCellValue(FileCountBox, FileCountBox, CStr(itemIndex))
+            SetCellValue(lblStatusPro, lblStatusPro, StringTable.GetString751() + CStr(itemIndex) + StringTable.GetString752())
+            SetCellValue(lblFiles, lblFiles, CStr(itemIndex))
 
             'If the File Adding is stopped, then return from the function completely.
             If _cancelRequested = True Then Return
@@ -75,7 +75,7 @@ Partial Public Class MainForm
             If prefix = StringTable.GetString753() Then
             Else
                 ' Rows are keyed by full path, so the same file is added only once.
-                If ResultsListView.Items.ContainsKey(strFilePath) Then
+                If lstFiles.Items.ContainsKey(strFilePath) Then
                     'Ignore, coz this file already exists in the added Files List
                 Else
                     ' Keeps the dot plus two characters, lowercased. ".DOCX" and ".doc" both
@@ -84,41 +84,41 @@ Partial Public Class MainForm
                     Select Case extension
                         Case StringTable.GetString754()
                             _extensionHandled = True
-                            AddFileEntries(ListView1, strFilename, strFilePath, 0)
+                            AddFileEntries(lstWordFiles, strFilename, strFilePath, 0)
                         Case StringTable.GetString755()
                             _extensionHandled = True
-                            AddFileEntries(ListView2, strFilename, strFilePath, 1)
+                            AddFileEntries(lstExcelFiles, strFilename, strFilePath, 1)
                         Case StringTable.GetString756()
                             _extensionHandled = True
-                            AddFileEntries(ListView3, strFilename, strFilePath, 2)
+                            AddFileEntries(lstPowerPointFiles, strFilename, strFilePath, 2)
                         Case StringTable.GetString757()
                             _extensionHandled = True
-                            AddFileEntries(ListView5, strFilename, strFilePath, 6)
+                            AddFileEntries(lstPublisherFiles, strFilename, strFilePath, 6)
                         Case StringTable.GetString758()
                             _extensionHandled = True
-                            AddFileEntries(ListView4, strFilename, strFilePath, 4)
+                            AddFileEntries(lstPDFFiles, strFilename, strFilePath, 4)
                     End Select
 
                     If Me._extensionHandled = False Then 'Check if the File type is supported or not
-                        AddFileEntries(UnsupportedListView, strFilename, strFilePath, 3)
+                        AddFileEntries(lstOtherFiles, strFilename, strFilePath, 3)
                     Else
                         ' Reset so the next file starts as unsupported until a case matches.
                         Me._extensionHandled = False
                     End If
 
                     'fill the name column with filepath for later handling
-                    SetItemField(ResultsListView, itemIndex, strFilePath)
+                    SetItemField(lstFiles, itemIndex, strFilePath)
 
                     'fill the remaining columns
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    SetItemField(ResultsListView, itemIndex, StringTable.GetString37())
-                    ' Advances only when a row was added, keeping it aligned with ResultsListView.
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    ' Advances only when a row was added, keeping it aligned with lstFiles.
                     itemIndex += 1
                 End If
 
@@ -164,12 +164,12 @@ Partial Public Class MainForm
         'This function will add all the files selected in the dialog.
 
         SetButtonsEnabled(False)
-        FileDialog.Filter = StringTable.GetString763()
+        openFileDialog1.Filter = StringTable.GetString763()
         ' Clears the previous selection. A cancelled dialog then yields an empty FileNames array,
         ' handled below.
-        FileDialog.FileName = Nothing
-        FileDialog.ShowDialog()
-        _selectedFiles = FileDialog.FileNames
+        openFileDialog1.FileName = Nothing
+        openFileDialog1.ShowDialog()
+        _selectedFiles = openFileDialog1.FileNames
         If _selectedFiles.Length = 0 Then
             SetButtonsEnabled(True)
             Return
@@ -177,13 +177,13 @@ Partial Public Class MainForm
 
         'Do all the GUI changes to Tinker with the GUI
         StatusText.Text = StringTable.GetString764()
-        VersionLabel.Text = StringTable.GetString765()
-        StartupPanel.Visible = False
-        OptionsPanel.Left = Me.Width / 2 - 125 : OptionsPanel.Top = Me.Height / 2 - 125 : OptionsPanel.BringToFront() : OptionsPanel.Visible = True
+        lblStatusPro.Text = StringTable.GetString765()
+        panelOtp.Visible = False
+        panelFileProcessing.Left = Me.Width / 2 - 125 : panelFileProcessing.Top = Me.Height / 2 - 125 : panelFileProcessing.BringToFront() : panelFileProcessing.Visible = True
         ' Lets the progress panel paint before loading starts on this thread.
         Application.DoEvents()
         ' Must be matched by EndUpdate on every exit path, or the list stops redrawing.
-        ResultsListView.BeginUpdate()
+        lstFiles.BeginUpdate()
 
         If _selectedFiles.Length > 0 Then
             LoadFiles()
@@ -191,15 +191,15 @@ Partial Public Class MainForm
         End If
 
 
-        FileCountBox.Text = ResultsListView.Items.Count
-        OptionsPanel.Visible = False
+        lblFiles.Text = lstFiles.Items.Count
+        panelFileProcessing.Visible = False
 
         'Tinkering done with the GUI
         StatusText.Text = StringTable.GetString766()
-        ResultsListView.EndUpdate()
+        lstFiles.EndUpdate()
         SetButtonsEnabled(True)
         ' Runs only after the buttons are enabled again.
-        If ArchiveCheckBox.Checked Then RunScan()
+        If chkAuto.Checked Then RunScan()
     End Sub
 
     Private Sub BrowseFolder()
@@ -210,25 +210,25 @@ Partial Public Class MainForm
 
         On Error Resume Next
 
-        FolderBrowserDialog2.Description = StringTable.GetString767()
+        folderBrowserDialog1.Description = StringTable.GetString767()
         ' Reset so a cancelled dialog leaves this value, which the next check treats as no folder
         ' chosen.
-        FolderBrowserDialog2.SelectedPath = StringTable.GetString37()
-        FolderBrowserDialog2.ShowDialog()
-        GetLabel04.Text = FolderBrowserDialog2.SelectedPath
+        folderBrowserDialog1.SelectedPath = StringTable.GetString37()
+        folderBrowserDialog1.ShowDialog()
+        lblSelectedDir.Text = folderBrowserDialog1.SelectedPath
 
-        If GetLabel04.Text = StringTable.GetString37() Then
+        If lblSelectedDir.Text = StringTable.GetString37() Then
             MsgBox(StringTable.GetString768())
             SetButtonsEnabled(True)
             Return
         Else
             'On "Include Subfolders" checked
-            If GetEnableCheckBox.Checked Then
+            If chkShowSer.Checked Then
 
                 'Do all the GUI changes to Tinker with the GUI
-                ConfirmScanPanel.Top = Me.Height / 2 - 210 : ConfirmScanPanel.Left = Me.Width / 2 - 200
-                ConfirmScanPanel.BringToFront()
-                ConfirmScanPanel.Visible = True
+                panelSearchDir.Top = Me.Height / 2 - 210 : panelSearchDir.Left = Me.Width / 2 - 200
+                panelSearchDir.BringToFront()
+                panelSearchDir.Visible = True
                 ' With subfolders included, nothing is scanned here. ScanFolder waits for the
                 ' confirm button, and the buttons stay disabled until it finishes.
                 Return
@@ -248,67 +248,67 @@ Partial Public Class MainForm
 
     Private Sub ScanFolder()
 
-        ConfirmScanPanel.Visible = False
+        panelSearchDir.Visible = False
 
         'Tinkering done with the GUI
         StatusText.Text = StringTable.GetString764()
-        VersionLabel.Text = StringTable.GetString765()
-        StartupPanel.Visible = False
+        lblStatusPro.Text = StringTable.GetString765()
+        panelOtp.Visible = False
 
-        OptionsPanel.Left = Me.Width / 2 - 125 : OptionsPanel.Top = Me.Height / 2 - 125 : OptionsPanel.BringToFront() : OptionsPanel.Visible = True
+        panelFileProcessing.Left = Me.Width / 2 - 125 : panelFileProcessing.Top = Me.Height / 2 - 125 : panelFileProcessing.BringToFront() : panelFileProcessing.Visible = True
         Application.DoEvents()
 
         ' Clears a stop left by an earlier run. LoadFiles sets it when the free limit is reached.
         _cancelRequested = False 'Set it back to false.
-        ResultsListView.BeginUpdate()
+        lstFiles.BeginUpdate()
 
-        If Directory.Exists(GetLabel04.Text) Then
+        If Directory.Exists(lblSelectedDir.Text) Then
 
             Dim pattern As String = StringTable.GetString769()
 
-            If Not GetCheckBox03.Checked Then
+            If Not chkAllFilesSerOn.Checked Then
                 pattern = StringTable.GetString37()
-                If GetCheckBox02.Checked Then
+                If chkWordFiles.Checked Then
                     pattern = StringTable.GetString770()
                 End If
-                If GetCheckBox01.Checked Then
+                If chkExcelFiles.Checked Then
                     pattern += StringTable.GetString771()
                 End If
-                If GetCheckBox04.Checked Then
+                If chkPowerpointFiles.Checked Then
                     pattern += StringTable.GetString772()
                 End If
-                If GetCheckBox05.Checked Then
+                If chkTextFiles.Checked Then
                     pattern += StringTable.GetString773()
                 End If
-                If GetCheckBox08.Checked Then
+                If chkPDFFiles.Checked Then
                     pattern += StringTable.GetString774()
                 End If
-                If GetCheckBox07.Checked Then
+                If chkPublisherFiles.Checked Then
                     pattern += StringTable.GetString775()
                 End If
-                If GetCheckBox06.Checked Then
+                If chkLoadOnly.Checked Then
                     ' This filter replaces every pattern chosen above rather than adding to it.
-                    pattern = StringTable.GetString776() & GetComboBox01.Text
+                    pattern = StringTable.GetString776() & cmbLoadOnly.Text
                 End If
 
-                ' If no filter contributed anything, the scan falls back to GetCheckBox03 and its
+                ' If no filter contributed anything, the scan falls back to chkAllFilesSerOn and its
                 ' pattern.
-                If pattern = StringTable.GetString37() Then GetCheckBox03.Checked = True : pattern = StringTable.GetString769()
+                If pattern = StringTable.GetString37() Then chkAllFilesSerOn.Checked = True : pattern = StringTable.GetString769()
             End If
 
             Dim searchOption As Integer = 0
-            ' Unless GetRadioButton02 is checked, only the chosen folder itself is read.
-            If Not GetRadioButton02.Checked Then
+            ' Unless optAllDirectories is checked, only the chosen folder itself is read.
+            If Not optAllDirectories.Checked Then
 
                 ' The worker is awaited with a DoEvents loop rather than a blocking wait. Its list
                 ' updates go through Me.Invoke, which only completes when this thread pumps
                 ' messages, so a plain wait would hang. _selectedFiles is replaced only after
                 ' IsBusy turns false, and RunWorkerAsync is never called while the worker is still
                 ' busy.
-                _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(GetLabel04.Text, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
+                _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(lblSelectedDir.Text, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
                 If _selectedFiles.Length > 0 Then
-                    ScanWorker.RunWorkerAsync()
-                    Do Until ScanWorker.IsBusy = False
+                    backgroundWorker1.RunWorkerAsync()
+                    Do Until backgroundWorker1.IsBusy = False
                         Application.DoEvents() 'We need to keep the UI responsive while the files are being added.
                     Loop
                     _selectedFiles = Nothing
@@ -321,7 +321,7 @@ Partial Public Class MainForm
                 Dim folderIndex As Integer = Nothing
                 Dim folderCount As Integer = Nothing
 
-                folders.Add(GetLabel04.Text)
+                folders.Add(lblSelectedDir.Text)
                 folderCount = 1
                 folderIndex = 0
                 ' Breadth-first walk. folders is the queue, folderIndex is the next entry, and
@@ -337,8 +337,8 @@ Partial Public Class MainForm
                     Try
                         _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(currentFolder, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
                         If _selectedFiles.Length > 0 Then
-                            ScanWorker.RunWorkerAsync()
-                            Do Until ScanWorker.IsBusy = False
+                            backgroundWorker1.RunWorkerAsync()
+                            Do Until backgroundWorker1.IsBusy = False
                                 Application.DoEvents() 'We need to keep the UI responsive while the files are being added.
                             Loop
                             _selectedFiles = Nothing
@@ -376,25 +376,25 @@ Partial Public Class MainForm
             MsgBox(StringTable.GetString778())
             ' The missing-folder exit ends the update and enables the buttons, the same as the
             ' normal end.
-            ResultsListView.EndUpdate()
+            lstFiles.EndUpdate()
             SetButtonsEnabled(True)
-            OptionsPanel.Visible = False
+            panelFileProcessing.Visible = False
             StatusText.Text = StringTable.GetString465()
             Return
         End If
 
-        FileCountBox.Text = ResultsListView.Items.Count
-        OptionsPanel.Visible = False
+        lblFiles.Text = lstFiles.Items.Count
+        panelFileProcessing.Visible = False
 
         'Tinkering done with the GUI
         StatusText.Text = StringTable.GetString465()
-        ResultsListView.EndUpdate()
+        lstFiles.EndUpdate()
         SetButtonsEnabled(True)
         ' RunScan is only offered when something was loaded.
-        If ResultsListView.Items.Count = 0 Then
+        If lstFiles.Items.Count = 0 Then
             MsgBox(StringTable.GetString779())
         Else
-            If ArchiveCheckBox.Checked Then RunScan()
+            If chkAuto.Checked Then RunScan()
         End If
 
     End Sub

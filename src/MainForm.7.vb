@@ -14,12 +14,12 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub SubtractItemTotals(ByVal ItemRemoved As System.Windows.Forms.ListViewItem)
         Try
-            EighteenthLabel.Text = CStr(CDbl(EighteenthLabel.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-            SixteenthLabel.Text = CStr(CDbl(SixteenthLabel.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-            FifteenthLabel.Text = CStr(CDbl(FifteenthLabel.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-            SeventeenthLabel.Text = CStr(CDbl(SeventeenthLabel.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-            TotalColumn8Label.Text = CStr(CDbl(TotalColumn8Label.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-            FourteenthLabel.Text = CStr(CDbl(FourteenthLabel.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+            lblWords.Text = CStr(CDbl(lblWords.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+            lblLines.Text = CStr(CDbl(lblLines.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+            lblPages.Text = CStr(CDbl(lblPages.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+            lblChars.Text = CStr(CDbl(lblChars.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+            lblCharsSp.Text = CStr(CDbl(lblCharsSp.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+            lblAmount.Text = CStr(CDbl(lblAmount.Text) - CDbl(ItemRemoved.SubItems(7).Text))
             ' This field is shared with RemoveItemFromList, so it is cleared before every match
             ' and again afterwards.
             _extensionHandled = False
@@ -28,54 +28,54 @@ Partial Public Class MainForm
             ' one in RemoveItemFromList, or totals and lists drift apart.
             Select Case Mid$(Path.GetExtension(ItemRemoved.SubItems(1).Text).ToString(), 1, 3).ToLower
                 Case StringTable.GetString754()
-                    GetSeventhLabel.Text = CStr(CDbl(GetSeventhLabel.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-                    GetSecondLabel.Text = CStr(CDbl(GetSecondLabel.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-                    GetFifthLabel.Text = CStr(CDbl(GetFifthLabel.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-                    GetFourthLabel.Text = CStr(CDbl(GetFourthLabel.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-                    GetThirdLabel.Text = CStr(CDbl(GetThirdLabel.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-                    GetNinthLabel.Text = CStr(CDbl(GetNinthLabel.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+                    lblWordsDoc.Text = CStr(CDbl(lblWordsDoc.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+                    lblLinesDoc.Text = CStr(CDbl(lblLinesDoc.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+                    lblPagesDoc.Text = CStr(CDbl(lblPagesDoc.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+                    lblCharactersDoc.Text = CStr(CDbl(lblCharactersDoc.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+                    lblCharsSpDoc.Text = CStr(CDbl(lblCharsSpDoc.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+                    lblAmountDoc.Text = CStr(CDbl(lblAmountDoc.Text) - CDbl(ItemRemoved.SubItems(7).Text))
                     _extensionHandled = True
                 Case StringTable.GetString755()
-                    GetTwentyFirstLabel.Text = CStr(CDbl(GetTwentyFirstLabel.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-                    GetSixteenthLabel.Text = CStr(CDbl(GetSixteenthLabel.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-                    GetNineteenthLabel.Text = CStr(CDbl(GetNineteenthLabel.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-                    TypeTwoColumn6Label.Text = CStr(CDbl(TypeTwoColumn6Label.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-                    GetSeventeenthLabel.Text = CStr(CDbl(GetSeventeenthLabel.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-                    TypeTwoColumn7Label.Text = CStr(CDbl(TypeTwoColumn7Label.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+                    lblWordsXls.Text = CStr(CDbl(lblWordsXls.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+                    lblLinesXls.Text = CStr(CDbl(lblLinesXls.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+                    lblPagesXls.Text = CStr(CDbl(lblPagesXls.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+                    lblCharsXls.Text = CStr(CDbl(lblCharsXls.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+                    lblCharsSpXls.Text = CStr(CDbl(lblCharsSpXls.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+                    lblAmountXls.Text = CStr(CDbl(lblAmountXls.Text) - CDbl(ItemRemoved.SubItems(7).Text))
                     _extensionHandled = True
                 Case StringTable.GetString756()
-                    TypeThreeColumn2Label.Text = CStr(CDbl(TypeThreeColumn2Label.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-                    TypeThreeColumn3Label.Text = CStr(CDbl(TypeThreeColumn3Label.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-                    TypeThreeColumn5Label.Text = CStr(CDbl(TypeThreeColumn5Label.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-                    TypeThreeColumn6Label.Text = CStr(CDbl(TypeThreeColumn6Label.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-                    TypeThreeColumn8Label.Text = CStr(CDbl(TypeThreeColumn8Label.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-                    TypeThreeColumn7Label.Text = CStr(CDbl(TypeThreeColumn7Label.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+                    lblWordsPpt.Text = CStr(CDbl(lblWordsPpt.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+                    lblLinesPpt.Text = CStr(CDbl(lblLinesPpt.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+                    lblPagesPpt.Text = CStr(CDbl(lblPagesPpt.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+                    lblCharsPpt.Text = CStr(CDbl(lblCharsPpt.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+                    lblCharsSpPpt.Text = CStr(CDbl(lblCharsSpPpt.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+                    lblAmountPpt.Text = CStr(CDbl(lblAmountPpt.Text) - CDbl(ItemRemoved.SubItems(7).Text))
                     _extensionHandled = True
                 Case StringTable.GetString757()
-                    PercentLabel.Text = CStr(CDbl(PercentLabel.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-                    TitleLabel.Text = CStr(CDbl(TitleLabel.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-                    SpeedLabel.Text = CStr(CDbl(SpeedLabel.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-                    ElapsedLabel.Text = CStr(CDbl(ElapsedLabel.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-                    StatusLabel.Text = CStr(CDbl(StatusLabel.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-                    TargetLabel.Text = CStr(CDbl(TargetLabel.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+                    lblWordsPub.Text = CStr(CDbl(lblWordsPub.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+                    lblLinesPub.Text = CStr(CDbl(lblLinesPub.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+                    lblPagesPub.Text = CStr(CDbl(lblPagesPub.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+                    lblCharsPub.Text = CStr(CDbl(lblCharsPub.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+                    lblCharsSpPub.Text = CStr(CDbl(lblCharsSpPub.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+                    lblAmountPub.Text = CStr(CDbl(lblAmountPub.Text) - CDbl(ItemRemoved.SubItems(7).Text))
                     _extensionHandled = True
                 Case StringTable.GetString758()
-                    TypeFiveColumn2Label.Text = CStr(CDbl(TypeFiveColumn2Label.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-                    TypeFiveColumn3Label.Text = CStr(CDbl(TypeFiveColumn3Label.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-                    TypeFiveColumn5Label.Text = CStr(CDbl(TypeFiveColumn5Label.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-                    TypeFiveColumn6Label.Text = CStr(CDbl(TypeFiveColumn6Label.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-                    TypeFiveColumn8Label.Text = CStr(CDbl(TypeFiveColumn8Label.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-                    TypeFiveColumn7Label.Text = CStr(CDbl(TypeFiveColumn7Label.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+                    lblWordsPdf.Text = CStr(CDbl(lblWordsPdf.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+                    lblLinesPdf.Text = CStr(CDbl(lblLinesPdf.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+                    lblPagesPdf.Text = CStr(CDbl(lblPagesPdf.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+                    lblCharsPdf.Text = CStr(CDbl(lblCharsPdf.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+                    lblCharsSpPdf.Text = CStr(CDbl(lblCharsSpPdf.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+                    lblAmountPdf.Text = CStr(CDbl(lblAmountPdf.Text) - CDbl(ItemRemoved.SubItems(7).Text))
                     _extensionHandled = True
             End Select
             ' Any extension that matches no case counts as an other type.
             If _extensionHandled = False Then
-                OtherTypesColumn2Label.Text = CStr(CDbl(OtherTypesColumn2Label.Text) - CDbl(ItemRemoved.SubItems(2).Text))
-                OtherTypesColumn3Label.Text = CStr(CDbl(OtherTypesColumn3Label.Text) - CDbl(ItemRemoved.SubItems(3).Text))
-                OtherTypesColumn5Label.Text = CStr(CDbl(OtherTypesColumn5Label.Text) - CDbl(ItemRemoved.SubItems(5).Text))
-                OtherTypesColumn6Label.Text = CStr(CDbl(OtherTypesColumn6Label.Text) - CDbl(ItemRemoved.SubItems(6).Text))
-                OtherTypesColumn8Label.Text = CStr(CDbl(OtherTypesColumn8Label.Text) - CDbl(ItemRemoved.SubItems(8).Text))
-                OtherTypesColumn7Label.Text = CStr(CDbl(OtherTypesColumn7Label.Text) - CDbl(ItemRemoved.SubItems(7).Text))
+                lblWordsOther.Text = CStr(CDbl(lblWordsOther.Text) - CDbl(ItemRemoved.SubItems(2).Text))
+                lblLinesOther.Text = CStr(CDbl(lblLinesOther.Text) - CDbl(ItemRemoved.SubItems(3).Text))
+                lblPagesOther.Text = CStr(CDbl(lblPagesOther.Text) - CDbl(ItemRemoved.SubItems(5).Text))
+                lblCharsOther.Text = CStr(CDbl(lblCharsOther.Text) - CDbl(ItemRemoved.SubItems(6).Text))
+                lblCharsSpOther.Text = CStr(CDbl(lblCharsSpOther.Text) - CDbl(ItemRemoved.SubItems(8).Text))
+                lblAmountOther.Text = CStr(CDbl(lblAmountOther.Text) - CDbl(ItemRemoved.SubItems(7).Text))
             Else
                 _extensionHandled = False
             End If
@@ -86,25 +86,25 @@ Partial Public Class MainForm
     ''' Each tab name maps to the list shown on that tab. A tab with no case does nothing.
     ''' </summary>
     Private Sub DeleteFromSelectedTab()
-        Select Case TabControl1.SelectedTab.Name
+        Select Case tabMain.SelectedTab.Name
             Case StringTable.GetString496()
-                DeleteSelectedItems(ResultsListView)
+                DeleteSelectedItems(lstFiles)
             Case StringTable.GetString497()
-                DeleteSelectedItems(TypeOneListView)
+                DeleteSelectedItems(lstWordFiles)
             Case StringTable.GetString500()
-                DeleteSelectedItems(ListView2)
+                DeleteSelectedItems(lstExcelFiles)
             Case StringTable.GetString503()
-                DeleteSelectedItems(ListView3)
+                DeleteSelectedItems(lstPowerPointFiles)
             Case StringTable.GetString509()
-                DeleteSelectedItems(ListView4)
+                DeleteSelectedItems(lstPDFFiles)
             Case StringTable.GetString506()
-                DeleteSelectedItems(TypeFourListView)
+                DeleteSelectedItems(lstPublisherFiles)
             Case StringTable.GetString512()
-                DeleteSelectedItems(OtherTypesListView)
+                DeleteSelectedItems(lstOtherFiles)
         End Select
     End Sub
     ''' <summary>
-    ''' Removes each selected row from its per-type list and from ResultsListView by the same key
+    ''' Removes each selected row from its per-type list and from lstFiles by the same key
     ''' (item.Name), so both lists must give a file the same Name.
     ''' </summary>
     Public Sub DeleteSelectedItems(ByVal ActiveListview As ListView)
@@ -119,21 +119,21 @@ Partial Public Class MainForm
         End If
         MsgRes = MsgBox(StringTable.GetString783(), MsgBoxStyle.YesNo, StringTable.GetString784())
         If MsgRes = MsgBoxResult.Yes Then
-            VersionLabel.Text = StringTable.GetString785()
-            OptionsPanel.Visible = True
+            lblStatusPro.Text = StringTable.GetString785()
+            panelFileProcessing.Visible = True
             ' Lets the label and panel repaint before the loop ties up the UI thread.
             System.Windows.Forms.Application.DoEvents()
             For Each item As ListViewItem In ActiveListview.SelectedItems()
                 ' Totals are read from the row before it leaves the lists.
                 SubtractItemTotals(item)
                 RemoveItemFromList(item.SubItems(1).Text, item.Name)
-                ResultsListView.Items.RemoveByKey(item.Name)
+                lstFiles.Items.RemoveByKey(item.Name)
             Next
-            ItemCountLabel.Text = CStr(ResultsListView.Items.Count)
+            lblFiles.Text = CStr(lstFiles.Items.Count)
         End If
         ' Runs on both answers, so a "No" also restores the idle label.
-        VersionLabel.Text = StringTable.GetString37()
-        OptionsPanel.Visible = False
+        lblStatusPro.Text = StringTable.GetString37()
+        panelFileProcessing.Visible = False
         Exit Sub
     End Sub
     ''' <summary>
@@ -145,23 +145,23 @@ Partial Public Class MainForm
             _extensionHandled = False
             Select Case Mid$(Path.GetExtension(FileName).ToString(), 1, 3).ToLower
                 Case StringTable.GetString754()
-                    TypeOneListView.Items(ListItemID).Remove()
+                    lstWordFiles.Items(ListItemID).Remove()
                     _extensionHandled = True
                 Case StringTable.GetString755()
-                    ListView2.Items(ListItemID).Remove()
+                    lstExcelFiles.Items(ListItemID).Remove()
                     _extensionHandled = True
                 Case StringTable.GetString756()
-                    ListView3.Items(ListItemID).Remove()
+                    lstPowerPointFiles.Items(ListItemID).Remove()
                     _extensionHandled = True
                 Case StringTable.GetString757()
-                    TypeFourListView.Items(ListItemID).Remove()
+                    lstPublisherFiles.Items(ListItemID).Remove()
                     _extensionHandled = True
                 Case StringTable.GetString758()
-                    ListView4.Items(ListItemID).Remove()
+                    lstPDFFiles.Items(ListItemID).Remove()
                     _extensionHandled = True
             End Select
             If _extensionHandled = False Then
-                OtherTypesListView.Items(ListItemID).Remove()
+                lstOtherFiles.Items(ListItemID).Remove()
             Else
                 _extensionHandled = False
             End If
@@ -175,44 +175,44 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ClearAllLists()
         Dim UserResponse As MsgBoxResult
-        If ResultsListView.Items.Count > 0 Then
+        If lstFiles.Items.Count > 0 Then
             UserResponse = MsgBox(StringTable.GetString786(), MsgBoxStyle.YesNo, StringTable.GetString787())
             If UserResponse = MsgBoxResult.Yes Then
-                ResultsListView.Items.Clear()
-                TypeOneListView.Items.Clear()
-                ListView2.Items.Clear()
-                ListView3.Items.Clear()
-                TypeFourListView.Items.Clear()
-                ListView4.Items.Clear()
-                OtherTypesListView.Items.Clear()
+                lstFiles.Items.Clear()
+                lstWordFiles.Items.Clear()
+                lstExcelFiles.Items.Clear()
+                lstPowerPointFiles.Items.Clear()
+                lstPublisherFiles.Items.Clear()
+                lstPDFFiles.Items.Clear()
+                lstOtherFiles.Items.Clear()
                 ResetCounters()
             End If
         Else
             MsgBox(StringTable.GetString788())
         End If
-        ItemCountLabel.Text = CStr(ResultsListView.Items.Count)
+        lblFiles.Text = CStr(lstFiles.Items.Count)
     End Sub
     Private Sub OnAllItemsColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
-        SortListByColumn(e, ResultsListView)
+        SortListByColumn(e, lstFiles)
     End Sub
     Private Sub OnImageColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
-        SortListByColumn(e, ListView2)
+        SortListByColumn(e, lstExcelFiles)
     End Sub
     Private Sub OnArchiveColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
-        SortListByColumn(e, ListView4)
+        SortListByColumn(e, lstPDFFiles)
     End Sub
     Private Sub OnAudioColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
-        SortListByColumn(e, ListView3)
+        SortListByColumn(e, lstPowerPointFiles)
     End Sub
     Private Sub OnUnmatchedColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
-        SortListByColumn(e, OtherTypesListView)
+        SortListByColumn(e, lstOtherFiles)
     End Sub
     ''' <summary>
-    ''' Sorting only happens while ReadOnlyCheckBox is checked. _sortColumn is one field for every
+    ''' Sorting only happens while chkAllSorting is checked. _sortColumn is one field for every
     ''' list, so clicking a header in another list strips the marker from the last sorted header.
     ''' </summary>
     Private Sub SortListByColumn(ByVal e As System.Windows.Forms.ColumnClickEventArgs, ByVal lstInstance As ListView)
-        If ReadOnlyCheckBox.Checked = True Then
+        If chkAllSorting.Checked = True Then
             Dim ser = lstInstance.Columns(e.Column)
             Dim order As SortOrder
             If (Me._sortColumn Is Nothing) Then
@@ -244,12 +244,12 @@ Partial Public Class MainForm
         End If
     End Sub
     ''' <summary>
-    ''' While ShowHiddenCheckBox is unchecked, every resize is cancelled. The intended widths are
+    ''' While chkAllowResizing is unchecked, every resize is cancelled. The intended widths are
     ''' 226 for the first column and 0 for the rest.
     ''' </summary>
     Private Sub OnColumnWidthChanging(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnWidthChangingEventArgs)
         On Error Resume Next
-        If ShowHiddenCheckBox.Checked = False Then
+        If chkAllowResizing.Checked = False Then
             If e.ColumnIndex = 0 Then
                 e.NewWidth = 226
             Else
@@ -259,7 +259,7 @@ Partial Public Class MainForm
         End If
     End Sub
     Public Sub UpdateStatusColumns()
-        For Each item As ListViewItem In ResultsListView.Items
+        For Each item As ListViewItem In lstFiles.Items
             ' Sub-item 4 is the per-row status. Each row is reset to the idle text before a new
             ' scan.
             If item.SubItems.Item(4).Text <> StringTable.GetString37() Then
@@ -273,25 +273,25 @@ Partial Public Class MainForm
 
 
     Private Sub RunScan()
-        VersionLabel.Text = StringTable.GetString791()
-        If ResultsListView.Items.Count = 0 Then
+        lblStatusPro.Text = StringTable.GetString791()
+        If lstFiles.Items.Count = 0 Then
             MsgBox(StringTable.GetString792())
         Else
             UpdateStatusColumns()
             ' The panel's left edge sits 125 pixels left of the form's centre, so a 1000-wide form
             ' gives Left 375. CInt rounds halves to even.
-            OptionsPanel.Left = CInt((Me.Width / 2) - 125)
-            OptionsPanel.Top = CInt((Me.Height / 2) - 125)
-            OptionsPanel.Visible = True
+            panelFileProcessing.Left = CInt((Me.Width / 2) - 125)
+            panelFileProcessing.Top = CInt((Me.Height / 2) - 125)
+            panelFileProcessing.Visible = True
             System.Windows.Forms.Application.DoEvents()
             ' Counters are zeroed before processing, so the scan rebuilds every total rather than
             ' adding to old ones.
             ResetCounters()
             SetButtonsEnabled(False)
             ProcessItems()
-            OptionsPanel.Visible = False
+            panelFileProcessing.Visible = False
         End If
-        VersionLabel.Text = StringTable.GetString37()
+        lblStatusPro.Text = StringTable.GetString37()
     End Sub
 
 

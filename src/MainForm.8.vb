@@ -26,51 +26,51 @@ Partial Public Class MainForm
 
     Private Sub ResetCounters()
         ' Assigning 0 converts to the text "0".
-        EighteenthLabel.Text = 0
-        FifteenthLabel.Text = 0
-        SixteenthLabel.Text = 0
-        SeventeenthLabel.Text = 0
-        CountLabel05.Text = 0
-        FourteenthLabel.Text = 0
-        PercentLabel.Text = 0
-        SpeedLabel.Text = 0
-        TitleLabel.Text = 0
-        ElapsedLabel.Text = 0
-        StatusLabel.Text = 0
-        TargetLabel.Text = 0
-        GetSeventhLabel.Text = 0
-        GetFifthLabel.Text = 0
-        GetSecondLabel.Text = 0
-        GetFourthLabel.Text = 0
-        GetThirdLabel.Text = 0
-        GetNinthLabel.Text = 0
-        GetTwentyFirstLabel.Text = 0
-        GetNineteenthLabel.Text = 0
-        GetSixteenthLabel.Text = 0
-        CountLabel22.Text = 0
-        GetSeventeenthLabel.Text = 0
-        CountLabel24.Text = 0
-        CountLabel25.Text = 0
-        CountLabel26.Text = 0
-        CountLabel27.Text = 0
-        CountLabel28.Text = 0
-        CountLabel29.Text = 0
-        CountLabel30.Text = 0
-        CountLabel31.Text = 0
-        CountLabel32.Text = 0
-        CountLabel33.Text = 0
-        CountLabel34.Text = 0
-        CountLabel35.Text = 0
-        CountLabel36.Text = 0
-        CountLabel37.Text = 0
-        CountLabel38.Text = 0
-        CountLabel39.Text = 0
-        CountLabel40.Text = 0
-        CountLabel41.Text = 0
-        CountLabel42.Text = 0
+        lblWords.Text = 0
+        lblPages.Text = 0
+        lblLines.Text = 0
+        lblChars.Text = 0
+        lblCharsSp.Text = 0
+        lblAmount.Text = 0
+        lblWordsPub.Text = 0
+        lblPagesPub.Text = 0
+        lblLinesPub.Text = 0
+        lblCharsPub.Text = 0
+        lblCharsSpPub.Text = 0
+        lblAmountPub.Text = 0
+        lblWordsDoc.Text = 0
+        lblPagesDoc.Text = 0
+        lblLinesDoc.Text = 0
+        lblCharactersDoc.Text = 0
+        lblCharsSpDoc.Text = 0
+        lblAmountDoc.Text = 0
+        lblWordsXls.Text = 0
+        lblPagesXls.Text = 0
+        lblLinesXls.Text = 0
+        lblCharsXls.Text = 0
+        lblCharsSpXls.Text = 0
+        lblAmountXls.Text = 0
+        lblWordsPpt.Text = 0
+        lblPagesPpt.Text = 0
+        lblLinesPpt.Text = 0
+        lblCharsPpt.Text = 0
+        lblCharsSpPpt.Text = 0
+        lblAmountPpt.Text = 0
+        lblWordsPdf.Text = 0
+        lblPagesPdf.Text = 0
+        lblLinesPdf.Text = 0
+        lblCharsPdf.Text = 0
+        lblCharsSpPdf.Text = 0
+        lblAmountPdf.Text = 0
+        lblWordsOther.Text = 0
+        lblPagesOther.Text = 0
+        lblLinesOther.Text = 0
+        lblCharsOther.Text = 0
+        lblCharsSpOther.Text = 0
+        lblAmountOther.Text = 0
 
 
-        VersionLabel.Text = StringTable.GetString37()
+        lblStatusPro.Text = StringTable.GetString37()
 
         _clickCount = 0
         _dragStartX = 0
@@ -85,10 +85,10 @@ Partial Public Class MainForm
 
 
     Private Sub SetButtonsEnabled(ByVal asp As Boolean)
-        MoveUpButton.Enabled = asp
-        GetMainMenu.Enabled = asp
-        MainToolStrip.Enabled = asp
-        ToolbarPanel.Enabled = asp
+        btnStartCounting.Enabled = asp
+        mnuMain.Enabled = asp
+        tlsMain.Enabled = asp
+        grpButtons.Enabled = asp
     End Sub
 
     Public Function CheckEngineInstalled() As Boolean
@@ -122,8 +122,8 @@ Partial Public Class MainForm
 
         Dim I As Integer = 0
 
-        GetApplyButton.Enabled = False
-        TabControl1.Enabled = False
+        cmdRefreshAmount.Enabled = False
+        tabMain.Enabled = False
 
         Try
 
@@ -134,7 +134,7 @@ Partial Public Class MainForm
             objexcelz = Nothing
 
 
-            If ListView4.Items.Count = 0 Then
+            If lstPDFFiles.Items.Count = 0 Then
 
             Else
 
@@ -148,14 +148,14 @@ Partial Public Class MainForm
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
-        FileProgressBar.Value = 0
+        pb1.Value = 0
 
-        FileProgressBar.Visible = True
+        pb1.Visible = True
         ' The maximum equals the item count because every item increments once, whether it is
         ' skipped or processed.
-        FileProgressBar.Maximum = ResultsListView.Items.Count
+        pb1.Maximum = lstFiles.Items.Count
 
-        For Each objitm As ListViewItem In ResultsListView.Items
+        For Each objitm As ListViewItem In lstFiles.Items
 
             objitm.UseItemStyleForSubItems = True
             objitm.EnsureVisible()
@@ -163,11 +163,11 @@ Partial Public Class MainForm
 
             objitm.SubItems(4).Text = StringTable.GetString800()
 
-            StatusText.Text = (objitm.Index + 1) & StringTable.GetString801() & ResultsListView.Items.Count & StringTable.GetString802() & objitm.SubItems(0).Text
+            StatusText.Text = (objitm.Index + 1) & StringTable.GetString801() & lstFiles.Items.Count & StringTable.GetString802() & objitm.SubItems(0).Text
 
-            VersionLabel.Text = StringTable.GetString803() & (objitm.Index + 1) & StringTable.GetString804() & ResultsListView.Items.Count
+            lblStatusPro.Text = StringTable.GetString803() & (objitm.Index + 1) & StringTable.GetString804() & lstFiles.Items.Count
 
-            FileProgressBar.Increment(1)
+            pb1.Increment(1)
             Application.DoEvents()
             _currentFile = objitm.SubItems(1).Text
             ' The first three characters include the dot, so ".docx" gives ".do". RouteByFileType
@@ -192,8 +192,8 @@ Partial Public Class MainForm
 
             ' The wait loop makes each file finish before the next starts, while DoEvents keeps
             ' the form repainting and responsive to a cancel click.
-            CopyWorker.RunWorkerAsync()
-            Do While CopyWorker.IsBusy
+            myBgWorker.RunWorkerAsync()
+            Do While myBgWorker.IsBusy
                 Application.DoEvents()
             Loop
             ' _hasError is read only after the worker has finished. It is reset only on the
@@ -218,46 +218,46 @@ Partial Public Class MainForm
         Next
 
         ReleaseComObjects()
-        ReadOnlyCheckBox.Enabled = True
+        chkAllSorting.Enabled = True
         SetButtonsEnabled(True)
-        GoButton.Enabled = True
-        SelectButton.Enabled = True
-        FileProgressBar.Visible = False
+        cmdRefreshReport.Enabled = True
+        btnOpenCleaner.Enabled = True
+        pb1.Visible = False
         StatusText.Text = StringTable.GetString808()
         ShowSummary()
-        TabControl1.Enabled = True
-        GetApplyButton.Enabled = True
+        tabMain.Enabled = True
+        cmdRefreshAmount.Enabled = True
 
     End Sub
 
     Public Sub ShowSummary()
 
         ' Input stays disabled while the summary panel is shown.
-        InputPanel.Enabled = False
+        tblMain.Enabled = False
 
-        GetActionPanel.BringToFront()
+        grpStatsPopup.BringToFront()
 
-        GetNoteLabelOne.Text = _fileSizeTotal
+        lblFiles1.Text = _fileSizeTotal
 
-        GetValueLabelThree.Text = EighteenthLabel.Text
-        GetStatusLabelThree.Text = SeventeenthLabel.Text
-        GetStatusLabelTwo.Text = CountLabel05.Text
-        GetStatusLabelOne.Text = SixteenthLabel.Text
-        GetValueLabelOne.Text = FifteenthLabel.Text
+        lblWords1.Text = lblWords.Text
+        lblChars1.Text = lblChars.Text
+        lblCharsSp1.Text = lblCharsSp.Text
+        lblLines1.Text = lblLines.Text
+        lblPages1.Text = lblPages.Text
 
-        GetNoteLabelThree.Text = StringTable.GetString809() & FourthComboBox.Text & StringTable.GetString810()
-        GetValueLabelFive.Text = FourteenthLabel.Text
-        GetInputBox.Text = StringTable.GetString811() & ResultsListView.Items.Count
-        GetEighthTextBox.Text = StringTable.GetString812() & _fileSizeTotal
-        GetSeventhTextBox.Text = StringTable.GetString813() & _elapsedTicks
-        GetSixthTextBox.Text = StringTable.GetString814() & WholeListView.Items.Count
-        GetFifthTextBox.Text = StringTable.GetString815() & ListView2.Items.Count
-        TextFileTotalBox.Text = StringTable.GetString816() & ListView3.Items.Count
-        GetThirdTextBox.Text = StringTable.GetString817() & ListView4.Items.Count
-        GetSecondTextBox.Text = StringTable.GetString818() & ListView5.Items.Count
-        GetFirstTextBox.Text = StringTable.GetString819() & ListView6.Items.Count
+        label81.Text = StringTable.GetString809() & cmbCurrency.Text & StringTable.GetString810()
+        lblAmount1.Text = lblAmount.Text
+        txtInfo9.Text = StringTable.GetString811() & lstFiles.Items.Count
+        txtInfo8.Text = StringTable.GetString812() & _fileSizeTotal
+        txtInfo7.Text = StringTable.GetString813() & _elapsedTicks
+        txtInfo6.Text = StringTable.GetString814() & lstWordFiles.Items.Count
+        txtInfo5.Text = StringTable.GetString815() & lstExcelFiles.Items.Count
+        txtInfo4.Text = StringTable.GetString816() & lstPowerPointFiles.Items.Count
+        txtInfo3.Text = StringTable.GetString817() & lstPDFFiles.Items.Count
+        txtInfo2.Text = StringTable.GetString818() & lstPublisherFiles.Items.Count
+        txtInfo1.Text = StringTable.GetString819() & lstOtherFiles.Items.Count
 
-        GetActionPanel.Visible = True
+        grpStatsPopup.Visible = True
 
     End Sub
 
@@ -277,7 +277,7 @@ Partial Public Class MainForm
             ExtractPdfText(_cachedSettings)
 
         ElseIf _currentDirectory = StringTable.GetString756() Then
-            CountDocumentWords()
+            CountDocument()
         ElseIf _currentDirectory = StringTable.GetString757() Then
             CountWords2()
         End If
@@ -288,35 +288,35 @@ Partial Public Class MainForm
     ''' selection with no matching branch keeps the previous value.
     ''' </summary>
     Private Sub ComputeRates()
-        Dim fple = GetText(SecondComboBox)
+        Dim fple = GetText(cmbLineUnit)
         If fple = StringTable.GetString182() Then
 
             ' FormatNumber rounds to 2 places without digit grouping, so CDbl reads the text back.
             ' For example, 1234.567 / 1 gives "1234.57", which becomes 1234.57. Empty text makes
             ' CDbl throw, and "0" gives Infinity.
-            LaborCost = CDbl(FormatNumber((SuppliesCost / CDbl(ServerTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            LaborCost = CDbl(FormatNumber((SuppliesCost / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fple = StringTable.GetString161() Then
 
-            LaborCost = CDbl(FormatNumber((MiscCost / CDbl(ServerTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            LaborCost = CDbl(FormatNumber((MiscCost / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fple = StringTable.GetString155() Then
 
-            LaborCost = CDbl(FormatNumber((PartsCost / CDbl(ServerTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            LaborCost = CDbl(FormatNumber((PartsCost / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         End If
 
 
-        Dim fplecp = GetText(ThirdComboBox)
+        Dim fplecp = GetText(cmbPageUnit)
         If fplecp = StringTable.GetString182() Then
 
-            TravelCost = CDbl(FormatNumber((SuppliesCost / CDbl(PortTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            TravelCost = CDbl(FormatNumber((SuppliesCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fplecp = StringTable.GetString161() Then
 
-            TravelCost = CDbl(FormatNumber((MiscCost / CDbl(PortTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            TravelCost = CDbl(FormatNumber((MiscCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fplecp = StringTable.GetString155() Then
 
-            TravelCost = CDbl(FormatNumber((PartsCost / CDbl(PortTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            TravelCost = CDbl(FormatNumber((PartsCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fplecp = StringTable.GetString187() Then
 
-            TravelCost = CDbl(FormatNumber((LaborCost / CDbl(PortTextBox.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            TravelCost = CDbl(FormatNumber((LaborCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
 
         End If
 
@@ -324,22 +324,22 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Writes the message into the list for the file type. Keys that match nothing fall through to
-    ''' ListView6, and WholeListView alone uses SetCellValue instead of column 4.
+    ''' lstOtherFiles. Column 4 of the row receives the message.
     ''' </summary>
     Private Sub ReportFailure(ByVal s As String, ByVal mnss1 As String)
 
         If s = StringTable.GetString754() Then
-            SetCellValue(WholeListView, _selectedItem.Name, mnss1)
+            SetSubItemText(lstWordFiles, _selectedItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString755() Then
-            SetSubItemText(ListView2, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstExcelFiles, _selectedItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString756() Then
-            SetSubItemText(ListView3, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstPowerPointFiles, _selectedItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString757() Then
-            SetSubItemText(ListView5, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstPublisherFiles, _selectedItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString758() Then
-            SetSubItemText(ListView4, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstPDFFiles, _selectedItem.Name, 4, mnss1)
         Else
-            SetSubItemText(ListView6, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstOtherFiles, _selectedItem.Name, 4, mnss1)
         End If
     End Sub
 

@@ -4,7 +4,6 @@ Partial Public Class MainForm
     Inherits Form
 
     Dim _cachedResult As Object
-    Dim CharacterTotal As Double
     Private Sub CountWords()
         ResetTotals()
         ' The thread culture is replaced for the whole count and put back on both the success path
@@ -40,7 +39,7 @@ Partial Public Class MainForm
             System.Threading.Thread.CurrentThread.CurrentCulture = cu
         Catch ex As Exception
             ' Requires _selectedItem to be set. The error text goes to column 4 of that row.
-            SetCellValue(ResultsListView, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             _hasError = True
             System.Threading.Thread.CurrentThread.CurrentCulture = cu
         End Try
@@ -67,16 +66,16 @@ Partial Public Class MainForm
                 Exit For
             End If
             SuppliesCost = SuppliesCost + CallByName(CallByName(_cachedResult, StringTable.GetString874(), CallType.Get), StringTable.GetString878(), CallType.Get, StringTable.GetString884() & sheetRange & StringTable.GetString885())
-            CharacterTotal = CharacterTotal + CallByName(CallByName(_cachedResult, StringTable.GetString874(), CallType.Get), StringTable.GetString878(), CallType.Get, StringTable.GetString886() & sheetRange & StringTable.GetString887())
+            MiscCost = MiscCost + CallByName(CallByName(_cachedResult, StringTable.GetString874(), CallType.Get), StringTable.GetString878(), CallType.Get, StringTable.GetString886() & sheetRange & StringTable.GetString887())
             ' Shape text is counted only when the box is checked.
-            If FirstCheckBox.Checked Then
+            If checkBox1.Checked Then
                 For Each element In CallByName(CallByName(_cachedResult, StringTable.GetString874(), CallType.Get), StringTable.GetString848(), CallType.Get)
                     ' Only shapes of type 1 or 17 carry text read this way. Each such shape adds
                     ' one to the word count on top of the separator-based difference.
                     If CallByName(element, StringTable.GetString853(), CallType.Get) = 1 Or CallByName(element, StringTable.GetString853(), CallType.Get) = 17 Then
                         PartsCost = PartsCost + Len(CallByName(CallByName(CallByName(element, StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get)) - Len(Replace(CallByName(CallByName(CallByName(element, StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37())) + 1
                         SuppliesCost += Len(Replace(CallByName(CallByName(CallByName(element, StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
-                        CharacterTotal += Len(CallByName(CallByName(CallByName(element, StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get))
+                        MiscCost += Len(CallByName(CallByName(CallByName(element, StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get))
                     End If
                     ' Types 24 and 21 are collections whose parts are read one by one, from 1 to
                     ' their count.
@@ -84,14 +83,14 @@ Partial Public Class MainForm
                         For partIndex = 1 To CInt(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString821(), CallType.Get))
                             PartsCost = PartsCost + Len(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get)) - Len(Replace(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37())) + 1
                             SuppliesCost = SuppliesCost + Len(Replace(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
-                            CharacterTotal = CharacterTotal + Len(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get))
+                            MiscCost = MiscCost + Len(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get))
                         Next
                     End If
                     If CallByName(element, StringTable.GetString853(), CallType.Get) = 21 Then
                         For partIndex = 1 To CInt(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString821(), CallType.Get))
                             PartsCost = PartsCost + Len(CallByName(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get)) - Len(Replace(CallByName(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37())) + 1
                             SuppliesCost = SuppliesCost + Len(Replace(CallByName(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
-                            CharacterTotal = CharacterTotal + Len(CallByName(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get))
+                            MiscCost = MiscCost + Len(CallByName(CallByName(CallByName(CallByName(CallByName(element, StringTable.GetString888(), CallType.Get), StringTable.GetString889(), CallType.Get, partIndex), StringTable.GetString849(), CallType.Get), StringTable.GetString182(), CallType.Get), StringTable.GetString855(), CallType.Get))
                         Next
                     End If
                 Next
