@@ -1,6 +1,7 @@
 Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
+    Friend WithEvents grpStatsOther As GroupBox
     Friend WithEvents panel49 As Panel
     Friend WithEvents label39 As Label
     Friend WithEvents panel50 As Panel
@@ -31,19 +32,20 @@ Partial Class MainForm
     Friend WithEvents cmdRefreshAmount As Button
     Friend WithEvents cmdRefreshReport As Button
     Friend WithEvents tabPublisher As TabPage
+    Friend WithEvents grpStatsPdf As GroupBox
     Friend WithEvents panel56 As Panel
     Friend WithEvents label48 As Label
     Friend WithEvents panel57 As Panel
-    Friend WithEvents label49 As Label
-    Friend WithEvents label50 As Label
-    Friend WithEvents label51 As Label
-    Friend WithEvents label52 As Label
+    Friend WithEvents lblLinesPdf As Label
+    Friend WithEvents lblCharsSpPdf As Label
+    Friend WithEvents lblCharsPdf As Label
+    Friend WithEvents lblPagesPdf As Label
     Friend WithEvents label53 As Label
-    Friend WithEvents label54 As Label
+    Friend WithEvents lblWordsPdf As Label
     Friend WithEvents label55 As Label
-    Friend WithEvents label56 As Label
+    Friend WithEvents lblAmountPdf As Label
     Friend WithEvents panel58 As Panel
-    Friend WithEvents label57 As Label
+    Friend WithEvents lblFilesPdf As Label
     Friend WithEvents label58 As Label
     Friend WithEvents label59 As Label
     Friend WithEvents panel59 As Panel
@@ -51,6 +53,14 @@ Partial Class MainForm
     Friend WithEvents label60 As Label
     Friend WithEvents label61 As Label
     Friend WithEvents panel61 As Panel
+    Friend WithEvents grpStatsPpt As GroupBox
+    Friend WithEvents lblWordsPpt As Label
+    Friend WithEvents lblLinesPpt As Label
+    Friend WithEvents lblPagesPpt As Label
+    Friend WithEvents lblCharsPpt As Label
+    Friend WithEvents lblCharsSpPpt As Label
+    Friend WithEvents lblAmountPpt As Label
+    Friend WithEvents lblFilesPpt As Label
     Friend WithEvents grpStatsPub As GroupBox
     Friend WithEvents panel62 As Panel
     Friend WithEvents label62 As Label
