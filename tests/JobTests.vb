@@ -3,6 +3,7 @@ Imports App.Views
 
 ' One test a job of the program, each through the main window as the program builds it.
 Public Class JobTests
+    Implements IDisposable
     Private ReadOnly dir As String = NewFolder()
 
     ' Two small text files, listed and counted.
@@ -44,7 +45,7 @@ Public Class JobTests
         Dim f = NewForm()
         Dim files = Counted(f)
         f.lstFiles.Items(files(0)).Selected = True
-        Assert.Single(Boxes(DialogResult.Yes, Sub() Run(f, "DeleteFromSelectedTab")))
+        Assert.Single(Boxes(DialogResult.Yes, Sub() f.cmdRemoveSelected.PerformClick()))
         Assert.Equal(1, f.lstFiles.Items.Count)
         Assert.False(f.lstOtherFiles.Items.ContainsKey(files(0)))
         Assert.Equal("2", f.lblWords.Text)
@@ -55,7 +56,7 @@ Public Class JobTests
     Sub RemoveAllClearsListsAndTotals()
         Dim f = NewForm()
         Counted(f)
-        Assert.Single(Boxes(DialogResult.Yes, Sub() Run(f, "ClearAllLists")))
+        Assert.Single(Boxes(DialogResult.Yes, Sub() f.cmdRemoveAll.PerformClick()))
         Assert.Equal(0, f.lstFiles.Items.Count + f.lstOtherFiles.Items.Count)
         Assert.Equal("0", f.lblWords.Text)
     End Sub
@@ -77,7 +78,6 @@ Public Class JobTests
         Assert.Equal("3", f.lblWordsPub.Text)
         Assert.Equal("3", f.lblWordsPdf.Text)
         Assert.Equal("15", Row(f.lstFiles, files(1))(8))
-        Assert.True(f.grpStatsPopup.Visible)
         Assert.Equal("5", f.lblFiles1.Text)
     End Sub
 
@@ -87,11 +87,11 @@ Public Class JobTests
         Dim files = Counted(f)
         f.txtRate.Text = "2"
         f.cmbRatingUnit.Text = Automation.StringTable.GetString182()
-        Run(f, "RecalculateAllTotals", Nothing, EventArgs.Empty)
+        f.cmdRefreshAmount.PerformClick()
         Assert.Equal("22", Row(f.lstFiles, files(0))(7))
         Assert.Equal("32", f.lblAmount.Text)
         f.txtLine.Text = "5"
-        Run(f, "RecalculateAllPrices", Nothing, EventArgs.Empty)
+        f.cmdRefreshReport.PerformClick()
         Assert.Equal("2.20", Row(f.lstFiles, files(0))(3))
     End Sub
 
@@ -126,11 +126,11 @@ Public Class JobTests
     Sub SaveReportWritesWordAndExcelReports()
         Dim f = NewForm()
         Counted(f)
-        Dim word = Report(Sub() Run(f, "OnExportClick2", Nothing, EventArgs.Empty))
+        Dim word = Report(Sub() ShowAndClick(f.btnExportReport, f.btnOpenReport))
         Assert.Contains("a.txt" & vbTab & "3", word)
         Assert.Contains(vbTab & "5" & vbTab, word)
         f.optXlReport.Checked = True
-        Assert.Contains("b.txt" & vbTab & "2", Report(Sub() Run(f, "OnExportClick2", Nothing, EventArgs.Empty)))
+        Assert.Contains("b.txt" & vbTab & "2", Report(Sub() ShowAndClick(f.btnExportReport, f.btnOpenReport)))
     End Sub
 
     <Fact>
@@ -140,10 +140,10 @@ Public Class JobTests
         Dim folder = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         Directory.CreateDirectory(folder)
         f.txtFinalTax.Text = "10"
-        Run(f, "RunCalculation")
+        f.btnExportStats.PerformClick()
         f.optNotepadStats.Checked = True
         Try
-            Run(f, "OnExportClick", Nothing, EventArgs.Empty)
+            f.btnOpenStats.PerformClick()
         Catch ex As ComponentModel.Win32Exception
             ' This Mono cannot open a document by its type; the file is written before that.
         End Try
@@ -180,7 +180,7 @@ Public Class JobTests
     <Fact>
     Sub HelpOpensTheHelpWindow()
         Dim f = NewForm()
-        Run(f, "ShowHelpWindow", Nothing, EventArgs.Empty)
+        f.cmdHelp.PerformClick()
         Assert.Contains(Application.OpenForms.OfType(Of HelpWindow)(), Function(h) h.Visible)
     End Sub
 
@@ -189,7 +189,7 @@ Public Class JobTests
         Dim f = NewForm()
         Assert.Single(Boxes(DialogResult.Cancel, Sub() f.Close()))
         Assert.True(f.Visible)
-        Run(f, "ShowBusyOverlay")
+        f.cmdExit.PerformClick()
         Assert.True(f.panelExit.Visible)
         f.btnExitCancel.PerformClick()
         Assert.False(f.panelExit.Visible)
@@ -222,11 +222,11 @@ Public Class JobTests
         Dim bad = TextFile(dir, "bad.pdf", "not a pdf")
         Add(f, good, empty, bad)
         Count(f)
-        Run(f, "OnRefreshClicked", Nothing, EventArgs.Empty)
+        ShowAndClick(f.btnOpenCleaner, f.btnClean)
         Assert.False(f.lstFiles.Items.ContainsKey(bad) OrElse f.lstPDFFiles.Items.ContainsKey(bad))
         Assert.Equal(2, f.lstFiles.Items.Count)
         f.optRemoveZeroRC.Checked = True
-        Run(f, "OnRefreshClicked", Nothing, EventArgs.Empty)
+        ShowAndClick(f.btnOpenCleaner, f.btnClean)
         Assert.Equal({good}, f.lstFiles.Items.Cast(Of ListViewItem)().Select(Function(i) i.Name).ToArray())
         Assert.Equal("2", f.lblWords.Text)
     End Sub
@@ -244,5 +244,9 @@ Public Class JobTests
         f.txtRate.Text = ""
         Run(f, "DefaultFirstField", Nothing, EventArgs.Empty)
         Assert.Equal(Automation.StringTable.GetString265(), f.txtRate.Text)
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        DisposeForms()
     End Sub
 End Class

@@ -5,6 +5,7 @@ Imports Automation
 ' The rules that the jobs rest on: type keys, the free limit, folder filters, totals, prices,
 ' sorting, number boxes, statistics and failing files.
 Public Class RuleTests
+    Implements IDisposable
     Private ReadOnly dir As String = NewFolder()
 
     <Fact>
@@ -68,7 +69,7 @@ Public Class RuleTests
         Count(f)
         f.tabMain.SelectedIndex = 1
         f.lstWordFiles.Items(doc).Selected = True
-        Assert.Single(Boxes(DialogResult.Yes, Sub() Run(f, "DeleteFromSelectedTab")))
+        Assert.Single(Boxes(DialogResult.Yes, Sub() f.cmdRemoveSelected.PerformClick()))
         Assert.False(f.lstFiles.Items.ContainsKey(doc))
         Assert.Equal("0", f.lblWordsDoc.Text)
         Assert.Equal("1", f.lblWords.Text)
@@ -89,7 +90,7 @@ Public Class RuleTests
         Count(f)
         Assert.Equal({"2", "0.5", "5", "6", "5"}, {3, 5, 7, 8, 6}.Select(Function(c) Row(f.lstFiles, txt)(c)).ToArray())
         f.cmbRatingUnit.Text = StringTable.GetString156()
-        Run(f, "RecalculateAllTotals", Nothing, EventArgs.Empty)
+        f.cmdRefreshAmount.PerformClick()
         Assert.Equal("20", Row(f.lstFiles, txt)(7))
     End Sub
 
@@ -153,7 +154,7 @@ Public Class RuleTests
         Add(f, Docx(dir, "a.docx", "one two"), TextFile(dir, "b.txt", "three"))
         Count(f)
         f.tabMain.SelectedIndex = 1
-        Run(f, "RunCalculation")
+        f.btnExportStats.PerformClick()
         Assert.StartsWith(StringTable.GetString911() & "1", f.txtTemp.Text.Replace(vbLf, vbCrLf))
         Assert.Contains(StringTable.GetString912() & "2", f.txtTemp.Text.Replace(vbLf, vbCrLf))
         Assert.True(f.panelStats.Visible)
@@ -198,12 +199,16 @@ Public Class RuleTests
         Dim before = Console.Out
         Console.SetOut(out)
         Try
-            Assert.Empty(Boxes(DialogResult.OK, Sub() Run(f, "OnExportClick2", Nothing, EventArgs.Empty)))
+            Assert.Empty(Boxes(DialogResult.OK, Sub() ShowAndClick(f.btnExportReport, f.btnOpenReport)))
         Finally
             Console.SetOut(before)
         End Try
         Dim report = File.ReadAllText(out.ToString().Split(New String() {"report written to "}, StringSplitOptions.None)(1).Trim())
         Assert.Contains("a.docx", report)
         Assert.DoesNotContain("b.txt", report)
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        DisposeForms()
     End Sub
 End Class

@@ -10,13 +10,24 @@ Imports App.Views
 Module Ui
     Private Const Any As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
+    Private ReadOnly forms As New List(Of Form)
+
     ' A new main window, shown (under Xvfb) so that its workers can Invoke onto it.
     Function NewForm() As MainForm
         Dim f As New MainForm()
+        forms.Add(f)
         f.Show()
         Application.DoEvents()
         Return f
     End Function
+
+    ' Disposes the windows of a test here, not in a finalizer, where Mono's tool strips fail.
+    Sub DisposeForms()
+        For Each f In forms.Concat(Application.OpenForms.OfType(Of Form)()).ToArray()
+            f.Dispose()
+        Next
+        forms.Clear()
+    End Sub
 
     Function Part(f As Object, name As String) As Object
         Dim p = f.GetType().GetProperty(name, Any)
@@ -66,7 +77,15 @@ Module Ui
 
     ' Counts every listed file (Start Counting) and closes the summary; fails on any message box.
     Sub Count(f As MainForm)
-        Assert.Empty(Boxes(DialogResult.OK, Sub() Run(f, "RunScan")))
+        Assert.Empty(Boxes(DialogResult.OK, Sub() f.btnStartCounting.PerformClick()))
+        Assert.True(f.grpStatsPopup.Visible)
+        f.btnCloseStats1.PerformClick()
+    End Sub
+
+    ' Opens a panel with its button, then presses a button on it.
+    Sub ShowAndClick(opener As Button, button As Button)
+        opener.PerformClick()
+        button.PerformClick()
     End Sub
 
     Function Row(list As ListView, path As String) As String()
