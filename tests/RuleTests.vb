@@ -187,6 +187,8 @@ Public Class RuleTests
         Count(f)
         Assert.Equal("6", Row(f.lstFiles, pdfFile)(2))
         Assert.Equal("5", Row(f.lstFiles, ppt)(2))
+        Assert.Equal("26", Row(f.lstFiles, ppt)(8))
+        Assert.Equal("26", f.lblCharsSpPpt.Text)
     End Sub
 
     <Fact>
