@@ -109,19 +109,6 @@ Public Class JobTests
         Assert.True(resize.Cancel)
     End Sub
 
-    ' What a stand-in printed as its report file while the step ran, read back.
-    Private Function Report(stepToRun As Action) As String
-        Dim out As New StringWriter()
-        Dim before = Console.Out
-        Console.SetOut(out)
-        Try
-            Assert.Empty(Boxes(DialogResult.OK, stepToRun))
-        Finally
-            Console.SetOut(before)
-        End Try
-        Return File.ReadAllText(out.ToString().Split(New String() {"report written to "}, StringSplitOptions.None)(1).Trim())
-    End Function
-
     <Fact>
     Sub SaveReportWritesWordAndExcelReports()
         Dim f = NewForm()

@@ -197,15 +197,7 @@ Public Class RuleTests
         Add(f, Docx(dir, "a.docx", "one two"), TextFile(dir, "b.txt", "three"))
         Count(f)
         f.tabMain.SelectedIndex = 1
-        Dim out As New StringWriter()
-        Dim before = Console.Out
-        Console.SetOut(out)
-        Try
-            Assert.Empty(Boxes(DialogResult.OK, Sub() ShowAndClick(f.btnExportReport, f.btnOpenReport)))
-        Finally
-            Console.SetOut(before)
-        End Try
-        Dim report = File.ReadAllText(out.ToString().Split(New String() {"report written to "}, StringSplitOptions.None)(1).Trim())
+        Dim report = Ui.Report(Sub() ShowAndClick(f.btnExportReport, f.btnOpenReport))
         Assert.Contains("a.docx", report)
         Assert.DoesNotContain("b.txt", report)
     End Sub

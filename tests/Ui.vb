@@ -88,6 +88,19 @@ Module Ui
         button.PerformClick()
     End Sub
 
+    ' What a stand-in printed as its report file while the step ran, read back.
+    Function Report(stepToRun As Action) As String
+        Dim out As New StringWriter()
+        Dim before = Console.Out
+        Console.SetOut(out)
+        Try
+            Assert.Empty(Boxes(DialogResult.OK, stepToRun))
+        Finally
+            Console.SetOut(before)
+        End Try
+        Return File.ReadAllText(out.ToString().Split(New String() {"report written to "}, StringSplitOptions.None)(1).Trim())
+    End Function
+
     Function Row(list As ListView, path As String) As String()
         Return list.Items(path).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray()
     End Function
