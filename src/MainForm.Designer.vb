@@ -329,7 +329,7 @@ Partial Class MainForm
         Me.MainMenuStrip = mnuMain
         Me.Controls.AddRange(New Control() {grpStatsPopup, panelSearchDir, panelFileProcessing, panelReport, panelStats, panelExit, panelRC, panelOtp, txtTemp, tblMain, statusStrip1, tlsMain, mnuMain})
 
-        '--- handlers (names.md "Events")
+        '--- handlers
         AddHandler cmdAddFiles.Click, AddressOf OnFirstModeClick
         AddHandler cmdAddFolder.Click, AddressOf OnSecondModeClick
         AddHandler cmdRemoveSelected.Click, AddressOf OnModeAClick

@@ -1,7 +1,7 @@
 ' Automation.StringTable: the program's string table. Every text that the code shows to the user,
 ' and every name it hands to the Office programs by late binding (members, ProgIDs, formulas,
 ' extension keys, search patterns, tab names, export file names), is read from here through
-' GetStringN(). Only the numbers that the code calls are defined; see /work/shared/strings.md.
+' GetStringN(). Only the numbers that the code calls are defined.
 
 Namespace Global.Automation
 
