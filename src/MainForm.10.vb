@@ -61,6 +61,12 @@ Partial Public Class MainForm
             ' and _hasError marks the failure.
             SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             Me._hasError = True
+            ' A presentation that was opened is closed here too, so it does not stay open in the
+            ' reused automation object.
+            Try
+                If document IsNot Nothing Then CallByName(document, Automation.StringTable.GetString79(), CallType.Method)
+            Catch
+            End Try
         End Try
 
     End Sub

@@ -47,15 +47,22 @@ Partial Public Class MainForm
             ' the file failed.
             SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             _hasError = True
+            ' A publication that was opened is closed here too, so it does not stay open in the
+            ' reused automation object.
+            Try
+                CallByName(CallByName(_automationObject, StringTable.GetString847(), CallType.Get), StringTable.GetString79(), CallType.Method)
+            Catch
+            End Try
         End Try
     End Sub
 
     Private Sub ExtractPdfText(ByRef stripper As Object)
         Dim text As String = StringTable.GetString37()
+        Dim document As org.pdfbox.pdmodel.PDDocument = Nothing
 
         ResetTotals()
         Try
-            Dim document As org.pdfbox.pdmodel.PDDocument = org.pdfbox.pdmodel.PDDocument.load(_currentFile)
+            document = org.pdfbox.pdmodel.PDDocument.load(_currentFile)
             Dim pageCount As Integer = document.getNumberOfPages()
             Dim page As Integer = 0
             ' Pages are read in batches of at most 100. For 250 pages the ranges are 1–100,
@@ -90,6 +97,9 @@ Partial Public Class MainForm
         Catch ex As Exception
             SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             _hasError = True
+        Finally
+            ' The loaded document is closed whether the count succeeded or failed.
+            If document IsNot Nothing Then document.close()
         End Try
     End Sub
 

@@ -305,14 +305,17 @@ Partial Public Class MainForm
                 ' messages, so a plain wait would hang. _selectedFiles is replaced only after
                 ' IsBusy turns false, and RunWorkerAsync is never called while the worker is still
                 ' busy.
-                _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(lblSelectedDir.Text, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
-                If _selectedFiles.Length > 0 Then
-                    backgroundWorker1.RunWorkerAsync()
-                    Do Until backgroundWorker1.IsBusy = False
-                        Application.DoEvents() 'We need to keep the UI responsive while the files are being added.
-                    Loop
-                    _selectedFiles = Nothing
-                End If
+                Try
+                    _selectedFiles = GetAllFiles.CustomDirectory.GetFiles(lblSelectedDir.Text, pattern.Replace(StringTable.GetString776(), StringTable.GetString777()), searchOption)
+                    If _selectedFiles.Length > 0 Then
+                        backgroundWorker1.RunWorkerAsync()
+                        Do Until backgroundWorker1.IsBusy = False
+                            Application.DoEvents() 'We need to keep the UI responsive while the files are being added.
+                        Loop
+                        _selectedFiles = Nothing
+                    End If
+                Catch ex As Exception
+                End Try
 
                 'THE MAIN SEARCHING PART
             Else
@@ -343,9 +346,10 @@ Partial Public Class MainForm
                             Loop
                             _selectedFiles = Nothing
                         End If
+                    Catch ex As Exception
                     Finally
                         ' folderIndex advances even when reading the folder's files throws, so the
-                        ' same entry is not read again.
+                        ' same entry is not read again; the error is swallowed and the walk goes on.
                         folderIndex += 1
                     End Try
 

@@ -92,11 +92,10 @@ Partial Public Class MainForm
     End Sub
 
     Public Function CheckEngineInstalled() As Boolean
-        ' CreateObject runs before On Error Resume Next, so a failure to create the object still
-        ' throws to the caller.
+        ' On Error Resume Next comes first, so a failure to create the object also gives False.
+        On Error Resume Next
         Dim objexcel = CreateObject(StringTable.GetString793(), StringTable.GetString37())
         Dim f As Object = StringTable.GetString794()
-        On Error Resume Next
         ' If this call fails, openwrkbk stays empty and the function returns False unless that
         ' matches the expected value.
         Dim openwrkbk = CallByName(objexcel, StringTable.GetString795(), CallType.Get, f & StringTable.GetString796())

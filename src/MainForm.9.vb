@@ -41,6 +41,7 @@ Partial Public Class MainForm
             ' Requires _selectedItem to be set. The error text goes to column 4 of that row.
             SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
             _hasError = True
+            ReleaseComObjects()
             System.Threading.Thread.CurrentThread.CurrentCulture = cu
         End Try
     End Sub
@@ -56,8 +57,12 @@ Partial Public Class MainForm
         For sheetIndex = 1 To CInt(CallByName(CallByName(CallByName(_cachedResult, StringTable.GetString872(), CallType.Get), StringTable.GetString873(), CallType.Get), StringTable.GetString821(), CallType.Get))
             ' The following reads go through a property of the application object, not through the
             ' indexed sheet, so this call on the indexed sheet has to come first.
+            Err.Clear()
             CallByName(CallByName(_cachedResult, StringTable.GetString873(), CallType.Get, sheetIndex), StringTable.GetString601(), CallType.Method)
             sheetRange = CStr(CallByName(CallByName(CallByName(CallByName(_cachedResult, StringTable.GetString874(), CallType.Get), StringTable.GetString875(), CallType.Get), StringTable.GetString876(), CallType.Get), StringTable.GetString877(), CallType.Get))
+            ' A sheet that cannot be activated or whose range cannot be read adds nothing, so the
+            ' sheet still active from the last pass is not counted again.
+            If Err.Number <> 0 Then Continue For
             PartsCost = PartsCost + CallByName(CallByName(_cachedResult, StringTable.GetString874(), CallType.Get), StringTable.GetString878(), CallType.Get, StringTable.GetString879() & sheetRange & StringTable.GetString880() & sheetRange & StringTable.GetString881() & sheetRange & StringTable.GetString882())
             ' When the running word total's text starts with this character, the total is zeroed
             ' and no further sheets are read. The other two totals keep what earlier sheets added.

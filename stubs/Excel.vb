@@ -224,6 +224,7 @@ Namespace Stubs.Excel
 
             For Each entry In pkg.Xml(main).Root.Element(X + "sheets").Elements(X + "sheet")
                 Dim sheet As New Worksheet(Me, CStr(entry.Attribute("name")))
+                sheet.Hidden = If(CStr(entry.Attribute("state")), "visible") <> "visible"
                 Dim part = pkg.Target(main, CStr(entry.Attribute(OpenXmlPackage.R + "id")))
                 Dim xml = pkg.Xml(part)
                 If xml IsNot Nothing Then
@@ -349,8 +350,11 @@ Namespace Stubs.Excel
 
         Public ReadOnly Property Name As String
         Public ReadOnly Property Shapes As New Shapes()
+        Friend Hidden As Boolean
 
+        ' Like Excel, a hidden sheet cannot be activated.
         Public Sub Activate()
+            If Hidden Then Throw New COMException("Sheet " & Name & " is hidden and cannot be activated.")
             _book.ActiveSheet = Me
         End Sub
 

@@ -21,6 +21,11 @@ Namespace org.pdfbox.pdmodel
         Public Function getNumberOfPages() As Integer
             Return Pdf.NumberOfPages
         End Function
+
+        ' Releases the document; it cannot be read after this.
+        Public Sub close()
+            Pdf.Dispose()
+        End Sub
     End Class
 
 End Namespace

@@ -32,6 +32,8 @@ Public Class JobTests
         Dim a = Docx(dir, "a.docx", "one")
         Dim c = Docx(dir, Path.Combine("sub", "c.docx"), "two")
         TextFile(dir, "b.txt", "x")
+        ' A subfolder whose files cannot be read (the backslash in its name leads Mono elsewhere).
+        Process.Start("mkdir", "'" & Path.Combine(dir, "un\readable") & "'").WaitForExit()
         f.lblSelectedDir.Text = dir
         Part(f, "chkAllFilesSerOn").Checked = False
         Part(f, "chkWordFiles").Checked = True
@@ -64,7 +66,7 @@ Public Class JobTests
     <Fact>
     Sub StartCountingSendsEachRowThroughItsCounter()
         Dim f = NewForm()
-        Dim files = {Docx(dir, "a.docx", "one two three" & vbLf & "four"), Xlsx(dir, "b.xlsx", "alpha beta", "gamma"),
+        Dim files = {Docx(dir, "a.docx", "one two three" & vbLf & "four"), Xlsx(dir, "b.xlsx", {"alpha beta", "gamma"}, hidden:={"hidden words"}),
             Pptx(dir, "c.pptx", "red green blue", "master words"), TextFile(dir, "d.pub", "one" & vbFormFeed & "three four"),
             Pdf(dir, "e.pdf", "hello pdf world")}
         Add(f, files)
