@@ -143,18 +143,16 @@ Module Ui
         Return Zip(Path.Combine(dir, name), parts)
     End Function
 
-    ' An Excel workbook: each text in its own row of column A of sheet One, and of a hidden sheet Two when given.
-    Function Xlsx(dir As String, name As String, cells As String(), Optional hidden As String() = Nothing) As String
+    ' An Excel workbook: each text in its own row of column A of sheet One, and of a hidden sheet Two.
+    Function Xlsx(dir As String, name As String, cells As String(), hidden As String()) As String
         Const X As String = "xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main"" xmlns:r=""http://schemas.openxmlformats.org/officeDocument/2006/relationships"""
         Dim sheet = Function(texts As String()) "<worksheet " & X & "><sheetData>" & String.Concat(texts.Select(Function(t, i) "<row r=""" & (i + 1) & """><c r=""A" & (i + 1) & """ t=""inlineStr""><is><t>" & t & "</t></is></c></row>")) & "</sheetData></worksheet>"
-        Dim parts As New Dictionary(Of String, String) From {
+        Return Zip(Path.Combine(dir, name), New Dictionary(Of String, String) From {
             {"_rels/.rels", Rels("rId1", "officeDocument", "xl/workbook.xml")},
             {"xl/_rels/workbook.xml.rels", Rels("rId1", "worksheet", "worksheets/sheet1.xml", "rId2", "worksheet", "worksheets/sheet2.xml")},
-            {"xl/workbook.xml", "<workbook " & X & "><sheets><sheet name=""One"" sheetId=""1"" r:id=""rId1""/>" &
-                If(hidden Is Nothing, "", "<sheet name=""Two"" sheetId=""2"" state=""hidden"" r:id=""rId2""/>") & "</sheets></workbook>"},
-            {"xl/worksheets/sheet1.xml", sheet(cells)}}
-        If hidden IsNot Nothing Then parts.Add("xl/worksheets/sheet2.xml", sheet(hidden))
-        Return Zip(Path.Combine(dir, name), parts)
+            {"xl/workbook.xml", "<workbook " & X & "><sheets><sheet name=""One"" sheetId=""1"" r:id=""rId1""/><sheet name=""Two"" sheetId=""2"" state=""hidden"" r:id=""rId2""/></sheets></workbook>"},
+            {"xl/worksheets/sheet1.xml", sheet(cells)},
+            {"xl/worksheets/sheet2.xml", sheet(hidden)}})
     End Function
 
     ' A PowerPoint presentation with one slide holding one text box, and a slide master with another.
