@@ -3,20 +3,20 @@
 ''' loading worker. Each one has the signature of the MainForm method that it wraps.
 ''' </summary>
 
-' SetItemFields (MainForm.6.vb): adds a row (key, text, image) to a list.
+' SetItemFields (MainForm.AddFiles.vb): adds a row (key, text, image) to a list.
 Public Delegate Sub ItemUpdateHandler(ByVal target As Object, ByVal imageIndex As Integer, ByVal text As String, ByVal key As String)
 
-' SetItemField (MainForm.6.vb): adds one sub-item to row index of a list.
+' SetItemField (MainForm.AddFiles.vb): adds one sub-item to row index of a list.
 Public Delegate Sub ItemTextHandler(ByVal target As Object, ByVal index As Integer, ByVal text As String)
 
-' GetText (MainForm.11.vb): reads the Text of a control.
+' GetText (MainForm.PublisherPdfCounters.vb): reads the Text of a control.
 Public Delegate Function GetTextHandler(ByVal control As Object) As String
 
-' SetCellValue (MainForm.11.vb): writes the Text of a label or a list cell.
+' SetCellValue (MainForm.PublisherPdfCounters.vb): writes the Text of a label or a list cell.
 Public Delegate Sub ItemCallback(ByVal control As Object, ByVal target As Object, ByVal value As String)
 
-' SetSubItemValue (MainForm.11.vb): writes a number into a sub-item of the row with that key.
+' SetSubItemValue (MainForm.PublisherPdfCounters.vb): writes a number into a sub-item of the row with that key.
 Public Delegate Sub ListViewValueAction(ByVal listView As System.Windows.Forms.ListView, ByVal key As String, ByVal index As Integer, ByVal value As Double)
 
-' SetSubItemText (MainForm.11.vb): writes a text into a sub-item of the row with that key.
+' SetSubItemText (MainForm.PublisherPdfCounters.vb): writes a text into a sub-item of the row with that key.
 Public Delegate Sub ListViewAction(ByVal listView As System.Windows.Forms.ListView, ByVal key As String, ByVal index As Integer, ByVal value As String)
