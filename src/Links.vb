@@ -3,7 +3,7 @@
 ''' </summary>
 Public NotInheritable Class Links
 
-    ' The address opened by OpenWebsiteLink and OpenSupportLink. A neutral placeholder.
+    ' The address opened by OpenRegisterLink and OpenSupportLink. A neutral placeholder.
     Public Const SupportUrl As String = "https://example.com/support"
 
     Private Sub New()

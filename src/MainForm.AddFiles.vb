@@ -199,7 +199,7 @@ Partial Public Class MainForm
         lstFiles.EndUpdate()
         SetButtonsEnabled(True)
         ' Runs only after the buttons are enabled again.
-        If chkAuto.Checked Then RunScan()
+        If chkAuto.Checked Then StartCounting()
     End Sub
 
     Private Sub BrowseFolder()
@@ -394,11 +394,11 @@ Partial Public Class MainForm
         StatusText.Text = StringTable.GetString465()
         lstFiles.EndUpdate()
         SetButtonsEnabled(True)
-        ' RunScan is only offered when something was loaded.
+        ' StartCounting is only offered when something was loaded.
         If lstFiles.Items.Count = 0 Then
             MsgBox(StringTable.GetString779())
         Else
-            If chkAuto.Checked Then RunScan()
+            If chkAuto.Checked Then StartCounting()
         End If
 
     End Sub
@@ -410,19 +410,19 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnModeAClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRemoveSelectedClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         DeleteFromSelectedTab()
     End Sub
 
-    Private Sub OnModeBClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRemoveAllClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ClearAllLists()
     End Sub
 
-    Private Sub OnModeCClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRemoveSelectedMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         DeleteFromSelectedTab()
     End Sub
 
-    Private Sub OnModeDClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRemoveAllMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ClearAllLists()
     End Sub
 

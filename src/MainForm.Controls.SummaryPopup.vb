@@ -54,17 +54,17 @@ Partial Class MainForm
     Private WithEvents label70 As System.Windows.Forms.Label
 
     ''' <summary>
-    ''' Each mode handler takes the same two steps, choosing files or a folder first and then
+    ''' Each add handler takes the same two steps, choosing files or a folder first and then
     ''' setting lblStatusPro.
     ''' </summary>
-    Private Sub OnFirstModeClick(sender As Object, e As EventArgs)
+    Private Sub OnAddFilesClick(sender As Object, e As EventArgs)
         BrowseFiles()
         ' Set only after BrowseFiles returns, so this text replaces anything the browse step wrote
         ' to lblStatusPro.
         lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub
 
-    Private Sub OnSecondModeClick(sender As Object, e As EventArgs)
+    Private Sub OnAddFolderClick(sender As Object, e As EventArgs)
         BrowseFolder()
         ' Set only after BrowseFolder returns, so this text replaces anything the browse step
         ' wrote to lblStatusPro.
@@ -72,15 +72,15 @@ Partial Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Does the same as OnFirstModeClick, so a change and a click on the first mode leave the same
+    ''' Does the same as OnAddFilesClick, so the menu item and the toolbar button leave the same
     ''' result.
     ''' </summary>
-    Private Sub OnFirstModeChanged(sender As Object, e As EventArgs)
+    Private Sub OnAddFilesMenuClick(sender As Object, e As EventArgs)
         BrowseFiles()
         lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub
 
-    Private Sub OnSecondModeChanged(sender As Object, e As EventArgs)
+    Private Sub OnAddFolderMenuClick(sender As Object, e As EventArgs)
         BrowseFolder()
         lblStatusPro.Text = Automation.StringTable.GetString37()
     End Sub

@@ -330,67 +330,67 @@ Partial Class MainForm
         Me.Controls.AddRange(New Control() {grpStatsPopup, panelSearchDir, panelFileProcessing, panelReport, panelStats, panelExit, panelRC, panelOtp, txtTemp, tblMain, statusStrip1, tlsMain, mnuMain})
 
         '--- handlers
-        AddHandler cmdAddFiles.Click, AddressOf OnFirstModeClick
-        AddHandler cmdAddFolder.Click, AddressOf OnSecondModeClick
-        AddHandler cmdRemoveSelected.Click, AddressOf OnModeAClick
-        AddHandler cmdRemoveAll.Click, AddressOf OnModeBClick
-        AddHandler cmdStartCounting.Click, AddressOf OnRunScanClick
+        AddHandler cmdAddFiles.Click, AddressOf OnAddFilesClick
+        AddHandler cmdAddFolder.Click, AddressOf OnAddFolderClick
+        AddHandler cmdRemoveSelected.Click, AddressOf OnRemoveSelectedClick
+        AddHandler cmdRemoveAll.Click, AddressOf OnRemoveAllClick
+        AddHandler cmdStartCounting.Click, AddressOf OnStartCountingClick
         AddHandler cmdSetting.Click, AddressOf SelectSecondTab
-        AddHandler cmdSaveReport.Click, AddressOf OnRefreshClick
+        AddHandler cmdSaveReport.Click, AddressOf OnSaveReportClick
         AddHandler cmdHelp.Click, AddressOf ShowHelpWindow
-        AddHandler btnRegister.Click, AddressOf OpenWebsiteLink
-        AddHandler mnuAddFiles.Click, AddressOf OnFirstModeChanged
-        AddHandler mnuAddFolders.Click, AddressOf OnSecondModeChanged
-        AddHandler mnuRemove.Click, AddressOf OnModeCClick
-        AddHandler mnuEmpty.Click, AddressOf OnModeDClick
-        AddHandler mnuSaveReport.Click, AddressOf OnMenuRefreshClick
+        AddHandler btnRegister.Click, AddressOf OpenRegisterLink
+        AddHandler mnuAddFiles.Click, AddressOf OnAddFilesMenuClick
+        AddHandler mnuAddFolders.Click, AddressOf OnAddFolderMenuClick
+        AddHandler mnuRemove.Click, AddressOf OnRemoveSelectedMenuClick
+        AddHandler mnuEmpty.Click, AddressOf OnRemoveAllMenuClick
+        AddHandler mnuSaveReport.Click, AddressOf OnSaveReportMenuClick
         AddHandler mnuExit.Click, AddressOf CloseForm
-        AddHandler mnuStartCounting.Click, AddressOf HandleStopRequest
+        AddHandler mnuStartCounting.Click, AddressOf OnStartCountingMenuClick
         AddHandler mnuReportOption.Click, AddressOf SelectSecondTabAlt
-        AddHandler mnuSaveOption.Click, AddressOf OnBeginCalculationClick
+        AddHandler mnuSaveOption.Click, AddressOf OnToolsSaveReportClick
         AddHandler mnuPreviewReport.Click, AddressOf SelectFirstTab
-        AddHandler exportStatisticsToolStripMenuItem.Click, AddressOf OnSelectedTabRefresh
+        AddHandler exportStatisticsToolStripMenuItem.Click, AddressOf OnExportStatisticsClick
         AddHandler mnuOnlineHelp.Click, AddressOf OpenSupportLink
-        AddHandler mnuRegister.Click, AddressOf OpenWebsiteLink
+        AddHandler mnuRegister.Click, AddressOf OpenRegisterLink
         AddHandler mnuAboutIt.Click, AddressOf ShowHelpWindow
         AddHandler aboutItToolStripMenuItem.Click, AddressOf ShowHelpWindow
-        AddHandler registerToolStripMenuItem.Click, AddressOf OpenWebsiteLink
+        AddHandler registerToolStripMenuItem.Click, AddressOf OpenRegisterLink
         AddHandler helpToolStripMenuItem.Click, AddressOf OpenSupportLink
-        AddHandler btnStartCounting.Click, AddressOf HandleStopClick
-        AddHandler btnExportReport.Click, AddressOf OnTabRefreshClick
-        AddHandler btnExportStats.Click, AddressOf OnCalculateClick
-        AddHandler cmdRefreshAmount.Click, AddressOf RecalculateAllTotals
-        AddHandler cmdRefreshReport.Click, AddressOf RecalculateAllPrices
-        AddHandler cmdExit.Click, AddressOf ShowBusyOverlay
+        AddHandler btnStartCounting.Click, AddressOf OnStartCountingButtonClick
+        AddHandler btnExportReport.Click, AddressOf OnExportReportClick
+        AddHandler btnExportStats.Click, AddressOf OnExportStatsClick
+        AddHandler cmdRefreshAmount.Click, AddressOf RecalculateAllAmounts
+        AddHandler cmdRefreshReport.Click, AddressOf RecalculateAllLinesAndPages
+        AddHandler cmdExit.Click, AddressOf ShowExitPanel
         AddHandler lblClose.Click, AddressOf CancelAndClose
         AddHandler btnLoadFiles.Click, AddressOf OnConfirmScanClick
-        AddHandler btnCancelSer.Click, AddressOf HideDialogAndEnable
-        AddHandler btnChangeFolder.Click, AddressOf HideDialogAndBrowse
-        AddHandler chkWordFiles.CheckedChanged, AddressOf OnFirstCheckChanged
-        AddHandler chkExcelFiles.CheckedChanged, AddressOf OnSecondCheckChanged
-        AddHandler chkPowerpointFiles.CheckedChanged, AddressOf OnThirdCheckChanged
-        AddHandler chkTextFiles.CheckedChanged, AddressOf OnFourthCheckChanged
-        AddHandler chkPDFFiles.CheckedChanged, AddressOf OnFifthCheckChanged
-        AddHandler chkPublisherFiles.CheckedChanged, AddressOf OnSixthCheckChanged
+        AddHandler btnCancelSer.Click, AddressOf HideSearchPanelAndEnable
+        AddHandler btnChangeFolder.Click, AddressOf HideSearchPanelAndBrowse
+        AddHandler chkWordFiles.CheckedChanged, AddressOf OnWordFilesCheckedChanged
+        AddHandler chkExcelFiles.CheckedChanged, AddressOf OnExcelFilesCheckedChanged
+        AddHandler chkPowerpointFiles.CheckedChanged, AddressOf OnPowerPointFilesCheckedChanged
+        AddHandler chkTextFiles.CheckedChanged, AddressOf OnTextFilesCheckedChanged
+        AddHandler chkPDFFiles.CheckedChanged, AddressOf OnPdfFilesCheckedChanged
+        AddHandler chkPublisherFiles.CheckedChanged, AddressOf OnPublisherFilesCheckedChanged
         AddHandler chkLoadOnly.CheckedChanged, AddressOf EnableComboWhenChecked
         AddHandler chkAllFilesSerOn.CheckedChanged, AddressOf ClearOthersWhenChecked
-        AddHandler btnOpenStats.Click, AddressOf OnExportClick
-        AddHandler btnCancelStats.Click, AddressOf HideSecondPanelAndEnable
-        AddHandler chkActiveListStats.CheckedChanged, AddressOf MirrorNinthToTenthCheck
-        AddHandler chkAllFilesStats.CheckedChanged, AddressOf ResetTabWhenTenthChecked
-        AddHandler btnOpenReport.Click, AddressOf OnExportClick2
-        AddHandler chkActiveListReport.CheckedChanged, AddressOf MirrorThirdToFourthCheck
-        AddHandler chkAllFilesReport.CheckedChanged, AddressOf ResetTabWhenFourthUnchecked
+        AddHandler btnOpenStats.Click, AddressOf OnOpenStatsClick
+        AddHandler btnCancelStats.Click, AddressOf HideStatsPanelAndEnable
+        AddHandler chkActiveListStats.CheckedChanged, AddressOf MirrorActiveListStatsCheck
+        AddHandler chkAllFilesStats.CheckedChanged, AddressOf ResetTabWhenAllFilesStatsChecked
+        AddHandler btnOpenReport.Click, AddressOf OnOpenReportClick
+        AddHandler chkActiveListReport.CheckedChanged, AddressOf MirrorActiveListReportCheck
+        AddHandler chkAllFilesReport.CheckedChanged, AddressOf ResetTabWhenAllFilesReportChecked
         AddHandler btnCancelReport.Click, Sub(sender As Object, e As EventArgs)
                                               panelReport.Visible = False
                                               grpButtons.Enabled = True
                                           End Sub
-        AddHandler cmdStop.Click, AddressOf ConfirmSaveChoice
-        AddHandler btnExitCancel.Click, AddressOf HideOverlayAndEnable
+        AddHandler cmdStop.Click, AddressOf ConfirmStop
+        AddHandler btnExitCancel.Click, AddressOf HideExitPanelAndEnable
         AddHandler button12.Click, AddressOf KillCurrentProcess
-        AddHandler btnCloseStats1.Click, AddressOf HidePanelAndEnable
-        AddHandler btnExportStats1.Click, AddressOf OnSelectedTabRefresh
-        AddHandler btnClean.Click, AddressOf OnRefreshClicked
+        AddHandler btnCloseStats1.Click, AddressOf HideSummaryAndEnable
+        AddHandler btnExportStats1.Click, AddressOf OnExportStatisticsClick
+        AddHandler btnClean.Click, AddressOf OnCleanClick
         AddHandler btnOpenCleaner.Click, Sub(sender As Object, e As EventArgs)
                                              panelRC.Left = (Me.ClientSize.Width - panelRC.Width) \ 2
                                              panelRC.Top = (Me.ClientSize.Height - panelRC.Height) \ 2
@@ -400,26 +400,26 @@ Partial Class MainForm
         AddHandler btnCancelCleaner.Click, Sub(sender As Object, e As EventArgs) panelRC.Visible = False
         AddHandler tabMain.SelectedIndexChanged, AddressOf UpdateTabCheckStates
         AddHandler lstFiles.ColumnClick, AddressOf OnAllItemsColumnClick
-        AddHandler lstWordFiles.ColumnClick, AddressOf OnColumnClickRecalc
-        AddHandler lstExcelFiles.ColumnClick, AddressOf OnImageColumnClick
-        AddHandler lstPowerPointFiles.ColumnClick, AddressOf OnAudioColumnClick
-        AddHandler lstPDFFiles.ColumnClick, AddressOf OnArchiveColumnClick
-        AddHandler lstOtherFiles.ColumnClick, AddressOf OnUnmatchedColumnClick
+        AddHandler lstWordFiles.ColumnClick, AddressOf OnWordColumnClick
+        AddHandler lstExcelFiles.ColumnClick, AddressOf OnExcelColumnClick
+        AddHandler lstPowerPointFiles.ColumnClick, AddressOf OnPowerPointColumnClick
+        AddHandler lstPDFFiles.ColumnClick, AddressOf OnPdfColumnClick
+        AddHandler lstOtherFiles.ColumnClick, AddressOf OnOtherColumnClick
         For Each list As ListView In New ListView() {lstFiles, lstWordFiles, lstExcelFiles, lstPowerPointFiles, lstPublisherFiles, lstPDFFiles, lstOtherFiles}
             AddHandler list.ColumnWidthChanging, AddressOf OnColumnWidthChanging
         Next
         AddHandler lstFiles.MouseDoubleClick, AddressOf OpenSelectedItemLink
-        AddHandler txtRate.Leave, AddressOf DefaultFirstField
-        AddHandler txtLine.Leave, AddressOf DefaultFieldTo55
-        AddHandler txtPage.Leave, AddressOf DefaultFieldTo1024
-        AddHandler txtFinalTax.Leave, AddressOf DefaultEmptyToZero
-        AddHandler txtFinalDiscount.Leave, AddressOf DefaultSecondEmptyToZero
-        AddHandler txtTax.Leave, AddressOf DefaultCountToZero
-        AddHandler txtDiscount.Leave, AddressOf DefaultSecondCountToZero
-        AddHandler txtTax.TextChanged, AddressOf CopyFirstToSecondText
-        AddHandler txtFinalTax.TextChanged, AddressOf CopyBackToFirst
-        AddHandler txtDiscount.TextChanged, AddressOf CopySecondTextBack
-        AddHandler txtFinalDiscount.TextChanged, AddressOf CopyBackToSecond
+        AddHandler txtRate.Leave, AddressOf DefaultEmptyRate
+        AddHandler txtLine.Leave, AddressOf DefaultEmptyLineLength
+        AddHandler txtPage.Leave, AddressOf DefaultEmptyPageLength
+        AddHandler txtFinalTax.Leave, AddressOf DefaultEmptyFinalTax
+        AddHandler txtFinalDiscount.Leave, AddressOf DefaultEmptyFinalDiscount
+        AddHandler txtTax.Leave, AddressOf DefaultEmptyTax
+        AddHandler txtDiscount.Leave, AddressOf DefaultEmptyDiscount
+        AddHandler txtTax.TextChanged, AddressOf CopyTaxToFinalTax
+        AddHandler txtFinalTax.TextChanged, AddressOf CopyFinalTaxToTax
+        AddHandler txtDiscount.TextChanged, AddressOf CopyDiscountToFinalDiscount
+        AddHandler txtFinalDiscount.TextChanged, AddressOf CopyFinalDiscountToDiscount
         AddHandler backgroundWorker1.DoWork, AddressOf OnLoadWorkerDoWork
         AddHandler myBgWorker.DoWork, AddressOf OnWorkerDoWork
 

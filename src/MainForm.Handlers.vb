@@ -7,15 +7,15 @@ Imports Automation
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnSelectedTabRefresh(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        RunCalculation()
+    Private Sub OnExportStatisticsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ShowStatisticsPanel()
     End Sub
     ''' <summary>
     ''' Tabs are matched by caption text, so the captions must equal these StringTable values. An
     ''' unmatched caption changes nothing. Other groups are not hidden; the chosen group is only
     ''' brought to the front.
     ''' </summary>
-    Private Sub ShowTabPanel()
+    Private Sub ShowTabTotals()
         Select Case tabMain.SelectedTab.Text
             Case StringTable.GetString498()
                 lblFilesDoc.Text = Me.lstWordFiles.Items.Count
@@ -65,11 +65,11 @@ Partial Public Class MainForm
             chkAllFilesStats.Checked = True
         End If
 
-        ShowTabPanel()
+        ShowTabTotals()
 
     End Sub
 
-    Private Sub MirrorNinthToTenthCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MirrorActiveListStatsCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If chkActiveListStats.Checked Then
             chkAllFilesStats.Checked = False
         Else
@@ -79,11 +79,11 @@ Partial Public Class MainForm
 
 
     ''' <summary>
-    ''' Together with MirrorNinthToTenthCheck, this keeps chkActiveListStats and chkAllFilesStats opposite.
+    ''' Together with MirrorActiveListStatsCheck, this keeps chkActiveListStats and chkAllFilesStats opposite.
     ''' Setting Checked to its current value raises no CheckedChanged, which ends the
     ''' back-and-forth. Checking chkAllFilesStats also returns tabMain to its first tab.
     ''' </summary>
-    Private Sub ResetTabWhenTenthChecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ResetTabWhenAllFilesStatsChecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If chkAllFilesStats.Checked Then
             chkActiveListStats.Checked = False
 
@@ -94,7 +94,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub MirrorThirdToFourthCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MirrorActiveListReportCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If chkActiveListReport.Checked Then
             chkAllFilesReport.Checked = False
         Else
@@ -106,7 +106,7 @@ Partial Public Class MainForm
     ''' Same pairing for chkActiveListReport and chkAllFilesReport. Checking chkAllFilesReport also returns to the first
     ''' tab.
     ''' </summary>
-    Private Sub ResetTabWhenFourthUnchecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ResetTabWhenAllFilesReportChecked(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If chkAllFilesReport.Checked Then
             chkActiveListReport.Checked = False
             tabMain.SelectedIndex = 0
@@ -123,7 +123,7 @@ Partial Public Class MainForm
     ''' in a price column are left out of both the recompute and that column's total. Both labels
     ''' are reset to 0 first, so an empty list shows 0.
     ''' </summary>
-    Private Sub SumPriceColumns(ByVal list As ListView, ByVal txt As Label, ByVal txt2 As Label)
+    Private Sub SumLineAndPageColumns(ByVal list As ListView, ByVal txt As Label, ByVal txt2 As Label)
         txt.Text = 0
         txt2.Text = 0
         ' Once this line runs, a failed conversion or division moves on to the next statement. The
@@ -172,7 +172,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' RecalculateRow runs before column 7 is read, so the total always uses the refreshed value.
     ''' </summary>
-    Private Sub SumSubItemSeven(ByVal list As ListView, ByVal txt As Label)
+    Private Sub SumAmountColumn(ByVal list As ListView, ByVal txt As Label)
         On Error Resume Next
         txt.Text = 0
 
@@ -186,27 +186,27 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub RecalculateAllTotals(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        SumSubItemSeven(lstFiles, lblAmount)
-        SumSubItemSeven(lstWordFiles, lblAmountDoc)
-        SumSubItemSeven(lstExcelFiles, lblAmountXls)
-        SumSubItemSeven(lstPowerPointFiles, lblAmountPpt)
-        SumSubItemSeven(lstPDFFiles, lblAmountPdf)
-        SumSubItemSeven(lstOtherFiles, lblAmountOther)
-        SumSubItemSeven(lstPublisherFiles, lblAmountPub)
+    Private Sub RecalculateAllAmounts(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        SumAmountColumn(lstFiles, lblAmount)
+        SumAmountColumn(lstWordFiles, lblAmountDoc)
+        SumAmountColumn(lstExcelFiles, lblAmountXls)
+        SumAmountColumn(lstPowerPointFiles, lblAmountPpt)
+        SumAmountColumn(lstPDFFiles, lblAmountPdf)
+        SumAmountColumn(lstOtherFiles, lblAmountOther)
+        SumAmountColumn(lstPublisherFiles, lblAmountPub)
 
 
     End Sub
-    Private Sub RecalculateAllPrices(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        SumPriceColumns(lstFiles, lblLines, lblPages)
-        SumPriceColumns(lstWordFiles, lblLinesDoc, lblPagesDoc)
-        SumPriceColumns(lstExcelFiles, lblLinesXls, lblPagesXls)
-        SumPriceColumns(lstPowerPointFiles, lblLinesPpt, lblPagesPpt)
-        SumPriceColumns(lstPDFFiles, lblLinesPdf, lblPagesPdf)
-        SumPriceColumns(lstOtherFiles, lblLinesOther, lblPagesOther)
-        SumPriceColumns(lstPublisherFiles, lblLinesPub, lblPagesPub)
+    Private Sub RecalculateAllLinesAndPages(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        SumLineAndPageColumns(lstFiles, lblLines, lblPages)
+        SumLineAndPageColumns(lstWordFiles, lblLinesDoc, lblPagesDoc)
+        SumLineAndPageColumns(lstExcelFiles, lblLinesXls, lblPagesXls)
+        SumLineAndPageColumns(lstPowerPointFiles, lblLinesPpt, lblPagesPpt)
+        SumLineAndPageColumns(lstPDFFiles, lblLinesPdf, lblPagesPdf)
+        SumLineAndPageColumns(lstOtherFiles, lblLinesOther, lblPagesOther)
+        SumLineAndPageColumns(lstPublisherFiles, lblLinesPub, lblPagesPub)
     End Sub
-    Private Sub OnColumnClickRecalc(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub OnWordColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         SortListByColumn(e, lstWordFiles)
 
     End Sub
@@ -216,7 +216,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub OpenWebsiteLink(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OpenRegisterLink(ByVal sender As Object, ByVal e As System.EventArgs)
         System.Diagnostics.Process.Start(Links.SupportUrl)
     End Sub
 
@@ -228,7 +228,7 @@ Partial Public Class MainForm
         Close()
     End Sub
 
-    Public Sub ShowBusyOverlay()
+    Public Sub ShowExitPanel()
         On Error Resume Next
         ' Everything after Then on this single line is conditional, so tblMain is
         ' disabled only when grpStatsPopup was visible.
@@ -256,8 +256,8 @@ Partial Public Class MainForm
         tabControl1.SelectedIndex = 1
     End Sub
 
-    Private Sub HandleStopClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        RunScan()
+    Private Sub OnStartCountingButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        StartCounting()
     End Sub
 
     Private Sub SelectSecondTabAlt(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -268,13 +268,13 @@ Partial Public Class MainForm
         tabControl1.SelectedIndex = 0
     End Sub
 
-    Private Sub HidePanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HideSummaryAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
         grpStatsPopup.Visible = False : tblMain.Enabled = True
     End Sub
-    Private Sub HideSecondPanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HideStatsPanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
         panelStats.Visible = False : tblMain.Enabled = True
     End Sub
-    Private Sub HideOverlayAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HideExitPanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
         panelExit.Visible = False : tblMain.Enabled = True
     End Sub
 
@@ -324,11 +324,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Empty numeric fields are refilled with 0, so later code never reads an empty string.
     ''' </summary>
-    Private Sub DefaultEmptyToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyFinalTax(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtFinalTax.TextLength = 0 Then txtFinalTax.Text = CStr(0)
     End Sub
 
-    Private Sub DefaultSecondEmptyToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyFinalDiscount(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtFinalDiscount.TextLength = 0 Then txtFinalDiscount.Text = CStr(0)
     End Sub
 
@@ -349,32 +349,32 @@ Partial Public Class MainForm
         My.Forms.HelpWindow.Show()
     End Sub
 
-    Private Sub DefaultFirstField(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyRate(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtRate.TextLength = 0 Then txtRate.Text = StringTable.GetString265()
     End Sub
 
     ''' <summary>
     ''' Refills an empty rate with 55. This field is the divisor for price column 3.
     ''' </summary>
-    Private Sub DefaultFieldTo55(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyLineLength(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtLine.TextLength = 0 Then txtLine.Text = CStr(55)
     End Sub
 
     ''' <summary>
     ''' Refills an empty rate with 1024. This field is the divisor for price column 5.
     ''' </summary>
-    Private Sub DefaultFieldTo1024(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyPageLength(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtPage.TextLength = 0 Then txtPage.Text = CStr(1024)
     End Sub
 
-    Private Sub HandleStopRequest(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        RunScan()
+    Private Sub OnStartCountingMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        StartCounting()
     End Sub
     ''' <summary>
     ''' Each Office object gets the same steps: its StringTable.GetString799() method is called by
     ''' name, the wrapper is released, and the field is set to Nothing. Then GC.Collect and
     ''' WaitForPendingFinalizers run so any leftover runtime wrappers are finalized. Because each
-    ''' field is cleared, a second call does nothing for objects already released. ShowBusyOverlay
+    ''' field is cleared, a second call does nothing for objects already released. ShowExitPanel
     ''' and ConfirmExit both call this. One Try covers every block, so an exception at any step
     ''' skips all the releases after it.
     ''' </summary>
@@ -442,7 +442,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub ConfirmSaveChoice(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ConfirmStop(ByVal sender As System.Object, ByVal e As System.EventArgs)
         lblStatusPro.Text = StringTable.GetString972()
 
         Dim AnswerBox As MsgBoxResult
@@ -459,14 +459,14 @@ Partial Public Class MainForm
             _cancelRequested = False
         End If
     End Sub
-    Private Sub HideDialogAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HideSearchPanelAndEnable(ByVal sender As System.Object, ByVal e As System.EventArgs)
         panelSearchDir.Visible = False
         SetButtonsEnabled(True)
 
 
     End Sub
 
-    Private Sub OnFirstCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnWordFilesCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         UncheckOtherBoxes(chkWordFiles)
 
     End Sub
@@ -484,27 +484,27 @@ Partial Public Class MainForm
         End If
 
     End Sub
-    Private Sub OnSecondCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnExcelFilesCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         UncheckOtherBoxes(chkExcelFiles)
 
     End Sub
 
-    Private Sub OnThirdCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPowerPointFilesCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         UncheckOtherBoxes(chkPowerpointFiles)
 
     End Sub
 
-    Private Sub OnFourthCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnTextFilesCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         UncheckOtherBoxes(chkTextFiles)
 
     End Sub
 
-    Private Sub OnFifthCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPdfFilesCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         UncheckOtherBoxes(chkPDFFiles)
 
     End Sub
 
-    Private Sub OnSixthCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPublisherFilesCheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         UncheckOtherBoxes(chkPublisherFiles)
 
     End Sub
@@ -552,7 +552,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub HideDialogAndBrowse(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HideSearchPanelAndBrowse(ByVal sender As System.Object, ByVal e As System.EventArgs)
         panelSearchDir.Visible = False
 
 
@@ -560,7 +560,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub DefaultCountToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyTax(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtTax.TextLength = 0 Then txtTax.Text = CStr(0)
     End Sub
 
@@ -568,23 +568,23 @@ Partial Public Class MainForm
     ''' txtTax and txtFinalTax copy each other's text in both directions, and so do
     ''' txtDiscount and txtFinalDiscount.
     ''' </summary>
-    Private Sub CopyFirstToSecondText(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CopyTaxToFinalTax(ByVal sender As System.Object, ByVal e As System.EventArgs)
         txtFinalTax.Text = txtTax.Text
     End Sub
 
-    Private Sub DefaultSecondCountToZero(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DefaultEmptyDiscount(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtDiscount.TextLength = 0 Then txtDiscount.Text = CStr(0)
     End Sub
 
-    Private Sub CopySecondTextBack(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CopyDiscountToFinalDiscount(ByVal sender As System.Object, ByVal e As System.EventArgs)
         txtFinalDiscount.Text = txtDiscount.Text
     End Sub
 
-    Private Sub CopyBackToFirst(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CopyFinalTaxToTax(ByVal sender As System.Object, ByVal e As System.EventArgs)
         txtTax.Text = txtFinalTax.Text
     End Sub
 
-    Private Sub CopyBackToSecond(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CopyFinalDiscountToDiscount(ByVal sender As System.Object, ByVal e As System.EventArgs)
         txtDiscount.Text = txtFinalDiscount.Text
 
     End Sub
@@ -608,8 +608,8 @@ Partial Public Class MainForm
         RouteByFileType()
     End Sub
 
-    Private Sub OnRefreshClicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        WaitForResponse()
+    Private Sub OnCleanClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        RemoveFailedOrEmptyRows()
     End Sub
 
     Private _cachedReport As Object

@@ -195,16 +195,16 @@ Partial Public Class MainForm
     Private Sub OnAllItemsColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         SortListByColumn(e, lstFiles)
     End Sub
-    Private Sub OnImageColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub OnExcelColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         SortListByColumn(e, lstExcelFiles)
     End Sub
-    Private Sub OnArchiveColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub OnPdfColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         SortListByColumn(e, lstPDFFiles)
     End Sub
-    Private Sub OnAudioColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub OnPowerPointColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         SortListByColumn(e, lstPowerPointFiles)
     End Sub
-    Private Sub OnUnmatchedColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub OnOtherColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         SortListByColumn(e, lstOtherFiles)
     End Sub
     ''' <summary>
@@ -267,12 +267,12 @@ Partial Public Class MainForm
             End If
         Next
     End Sub
-    Private Sub OnRunScanClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        RunScan()
+    Private Sub OnStartCountingClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        StartCounting()
     End Sub
 
 
-    Private Sub RunScan()
+    Private Sub StartCounting()
         lblStatusPro.Text = StringTable.GetString791()
         If lstFiles.Items.Count = 0 Then
             MsgBox(StringTable.GetString792())

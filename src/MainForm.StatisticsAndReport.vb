@@ -3,7 +3,7 @@ Imports Automation
 Partial Public Class MainForm
     Inherits Form
 
-    Sub RunCalculation()
+    Sub ShowStatisticsPanel()
         ' With no results there is nothing to calculate, so the button is turned back on and the
         ' method returns.
         If lstFiles.Items.Count = 0 Then
@@ -50,17 +50,17 @@ Partial Public Class MainForm
             panelStats.Visible = True
         End If
     End Sub
-    Private Sub OnCalculateClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        RunCalculation()
+    Private Sub OnExportStatsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ShowStatisticsPanel()
     End Sub
-    Private Sub OnRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        BeginCalculation()
+    Private Sub OnSaveReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ShowReportPanel()
     End Sub
-    Private Sub OnTabRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        BeginCalculation()
+    Private Sub OnExportReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ShowReportPanel()
     End Sub
-    Private Sub OnMenuRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        BeginCalculation()
+    Private Sub OnSaveReportMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ShowReportPanel()
     End Sub
     ''' <summary>
     ''' If the tab caption has no match, nothing is appended.
@@ -83,7 +83,7 @@ Partial Public Class MainForm
                 AppendListRecord(flag, lstFiles, lblAmount.Text, lblWords.Text, lblLines.Text, lblPages.Text, lblChars.Text, lblCharsSp.Text)
         End Select
     End Sub
-    Private Sub OnExportClick2(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.panelReport.Visible = False
         Me.grpButtons.Enabled = True
         lblStatusPro.Text = StringTable.GetString937

@@ -166,7 +166,7 @@ Partial Public Class MainForm
 		Me.MiscCost = 0.0
 	End Sub
 
-	Public Sub BeginCalculation()
+	Public Sub ShowReportPanel()
 
 
 		' With no rows there is nothing to price, so the button and progress panel are left
@@ -177,7 +177,7 @@ Partial Public Class MainForm
 		End If
 
 
-		' Stays disabled until OnExportClick turns it back on.
+		' Stays disabled until OnOpenReportClick turns it back on.
 		grpButtons.Enabled = False
 		prgBar.Value = 0
 		prgBar.Visible = True
@@ -191,8 +191,8 @@ Partial Public Class MainForm
 	End Sub
 
 
-	Private Sub OnBeginCalculationClick(ByVal sender As Object, ByVal e As EventArgs)
-		BeginCalculation()
+	Private Sub OnToolsSaveReportClick(ByVal sender As Object, ByVal e As EventArgs)
+		ShowReportPanel()
 	End Sub
 
 	Private Sub FillSummary(ByVal firstValue As String, ByVal secondValue As String, ByVal thirdValue As String, ByVal fourthValue As String, ByVal fifthValue As String, ByVal sixthValue As String, ByVal baseAmount As String)
@@ -217,8 +217,8 @@ Partial Public Class MainForm
 		End Try
 	End Sub
 
-	Private Sub OnExportClick(ByVal sender As Object, ByVal e As EventArgs)
-		' Re-enables the button disabled in BeginCalculation.
+	Private Sub OnOpenStatsClick(ByVal sender As Object, ByVal e As EventArgs)
+		' Re-enables the button disabled in ShowStatisticsPanel.
 		panelStats.Visible = False
 		grpButtons.Enabled = True
 

@@ -136,7 +136,7 @@ Partial Public Class MainForm
     ''' (optRemoveZeroRC), lowering the totals as Remove Selected does. The rows are collected first
     ''' and removed after.
     ''' </summary>
-    Private Sub WaitForResponse()
+    Private Sub RemoveFailedOrEmptyRows()
         Dim doomed As New List(Of ListViewItem)
         For Each item As ListViewItem In lstFiles.Items
             If item.SubItems.Count < 5 Then Continue For

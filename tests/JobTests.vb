@@ -231,7 +231,7 @@ Public Class JobTests
         Run(f.txtRate, "DecimalTextBox_KeyPress", f.txtRate, digit)
         Assert.False(digit.Handled)
         f.txtRate.Text = ""
-        Run(f, "DefaultFirstField", Nothing, EventArgs.Empty)
+        Run(f, "DefaultEmptyRate", Nothing, EventArgs.Empty)
         Assert.Equal(Automation.StringTable.GetString265(), f.txtRate.Text)
     End Sub
 

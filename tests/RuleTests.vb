@@ -125,9 +125,9 @@ Public Class RuleTests
         f.txtLine.Text = ""
         f.txtPage.Text = ""
         f.txtFinalDiscount.Text = ""
-        Run(f, "DefaultFieldTo55", Nothing, EventArgs.Empty)
-        Run(f, "DefaultFieldTo1024", Nothing, EventArgs.Empty)
-        Run(f, "DefaultSecondEmptyToZero", Nothing, EventArgs.Empty)
+        Run(f, "DefaultEmptyLineLength", Nothing, EventArgs.Empty)
+        Run(f, "DefaultEmptyPageLength", Nothing, EventArgs.Empty)
+        Run(f, "DefaultEmptyFinalDiscount", Nothing, EventArgs.Empty)
         Assert.Equal({"55", "1024", "0"}, {f.txtLine.Text, f.txtPage.Text, f.txtFinalDiscount.Text})
         f.txtTax.Text = "7"
         Assert.Equal("7", f.txtFinalTax.Text)
