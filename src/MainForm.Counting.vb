@@ -11,16 +11,16 @@ Partial Public Class MainForm
     Inherits Form
 
 #Region " Vars "
-    Private _fileSizeTotal As Long
-    Private _elapsedTicks As Long
-    Private _comObject As Object
+    Private _countedFiles As Long
+    Private _failedFiles As Long
+    Private _wordApp As Object
     Private _currentExtension As String
-    Private _cachedSettings As Object
-    Private PartsCost As Double
-    Private LaborCost As Double
-    Private TravelCost As Double
-    Private MiscCost As Double
-    Private SuppliesCost As Double
+    Private _pdfStripper As Object
+    Private CountedWords As Double
+    Private CountedLines As Double
+    Private CountedPages As Double
+    Private CountedCharsSp As Double
+    Private CountedChars As Double
 #End Region
 
 
@@ -114,9 +114,9 @@ Partial Public Class MainForm
         Dim doTime As Boolean = CheckEngineInstalled()
 
         _currentFile = StringTable.GetString37()
-        _currentDirectory = StringTable.GetString37()
-        _fileSizeTotal = 0
-        _elapsedTicks = 0
+        _currentTypeKey = StringTable.GetString37()
+        _countedFiles = 0
+        _failedFiles = 0
         Dim Total As Integer
 
         Dim I As Integer = 0
@@ -139,7 +139,7 @@ Partial Public Class MainForm
 
                 ' One PDFTextStripper is created up front when PDFs are listed. RouteByFileType
                 ' creates it lazily otherwise, and then reuses it for every PDF.
-                _cachedSettings = New PDFTextStripper
+                _pdfStripper = New PDFTextStripper
 
 
             End If
@@ -171,9 +171,9 @@ Partial Public Class MainForm
             _currentFile = objitm.SubItems(1).Text
             ' The first three characters include the dot, so ".docx" gives ".do". RouteByFileType
             ' routes on this short key.
-            _currentDirectory = Mid(Path.GetExtension(_currentFile), 1, 3).ToLower
+            _currentTypeKey = Mid(Path.GetExtension(_currentFile), 1, 3).ToLower
 
-            _selectedItem = objitm
+            _currentItem = objitm
             _currentExtension = Path.GetExtension(_currentFile)
 
 
@@ -199,11 +199,11 @@ Partial Public Class MainForm
             ' failure path, so the next file always starts with it False.
             If _hasError = False Then
                 objitm.SubItems(4).Text = StringTable.GetString807()
-                ' _fileSizeTotal counts files that succeeded and _elapsedTicks counts files that
+                ' _countedFiles counts files that succeeded and _failedFiles counts files that
                 ' failed. ShowSummary displays both.
-                _fileSizeTotal = _fileSizeTotal + 1
+                _countedFiles = _countedFiles + 1
             Else
-                _elapsedTicks = _elapsedTicks + 1
+                _failedFiles = _failedFiles + 1
                 _hasError = False
             End If
             objitm.BackColor = Color.Transparent
@@ -236,7 +236,7 @@ Partial Public Class MainForm
 
         grpStatsPopup.BringToFront()
 
-        lblFiles1.Text = _fileSizeTotal
+        lblFiles1.Text = _countedFiles
 
         lblWords1.Text = lblWords.Text
         lblChars1.Text = lblChars.Text
@@ -247,8 +247,8 @@ Partial Public Class MainForm
         label81.Text = StringTable.GetString809() & cmbCurrency.Text & StringTable.GetString810()
         lblAmount1.Text = lblAmount.Text
         txtInfo9.Text = StringTable.GetString811() & lstFiles.Items.Count
-        txtInfo8.Text = StringTable.GetString812() & _fileSizeTotal
-        txtInfo7.Text = StringTable.GetString813() & _elapsedTicks
+        txtInfo8.Text = StringTable.GetString812() & _countedFiles
+        txtInfo7.Text = StringTable.GetString813() & _failedFiles
         txtInfo6.Text = StringTable.GetString814() & lstWordFiles.Items.Count
         txtInfo5.Text = StringTable.GetString815() & lstExcelFiles.Items.Count
         txtInfo4.Text = StringTable.GetString816() & lstPowerPointFiles.Items.Count
@@ -262,60 +262,60 @@ Partial Public Class MainForm
 
     Private Sub RouteByFileType()
 
-        ' Any key outside the four known ones goes to ConvertCurrentFile.
-        If _currentDirectory <> StringTable.GetString755() And _currentDirectory <> StringTable.GetString756() And _currentDirectory <> StringTable.GetString758() And _currentDirectory <> StringTable.GetString757() Then
-            ConvertCurrentFile()
-        ElseIf _currentDirectory = StringTable.GetString755() Then
-            CountWords()
+        ' Any key outside the four known ones goes to CountWordFile.
+        If _currentTypeKey <> StringTable.GetString755() And _currentTypeKey <> StringTable.GetString756() And _currentTypeKey <> StringTable.GetString758() And _currentTypeKey <> StringTable.GetString757() Then
+            CountWordFile()
+        ElseIf _currentTypeKey = StringTable.GetString755() Then
+            CountExcelFile()
 
-        ElseIf _currentDirectory = StringTable.GetString758() Then
+        ElseIf _currentTypeKey = StringTable.GetString758() Then
 
-            If _cachedSettings Is Nothing Then
-                _cachedSettings = New PDFTextStripper
+            If _pdfStripper Is Nothing Then
+                _pdfStripper = New PDFTextStripper
             End If
-            ExtractPdfText(_cachedSettings)
+            CountPdfFile(_pdfStripper)
 
-        ElseIf _currentDirectory = StringTable.GetString756() Then
-            CountDocument()
-        ElseIf _currentDirectory = StringTable.GetString757() Then
-            CountWords2()
+        ElseIf _currentTypeKey = StringTable.GetString756() Then
+            CountPowerPointFile()
+        ElseIf _currentTypeKey = StringTable.GetString757() Then
+            CountPublisherFile()
         End If
     End Sub
 
     ''' <summary>
-    ''' LaborCost must be set before TravelCost, because one TravelCost branch divides LaborCost. A
+    ''' CountedLines must be set before CountedPages, because one CountedPages branch divides CountedLines. A
     ''' selection with no matching branch keeps the previous value.
     ''' </summary>
-    Private Sub ComputeRates()
+    Private Sub ComputeLinesAndPages()
         Dim fple = GetText(cmbLineUnit)
         If fple = StringTable.GetString182() Then
 
             ' FormatNumber rounds to 2 places without digit grouping, so CDbl reads the text back.
             ' For example, 1234.567 / 1 gives "1234.57", which becomes 1234.57. Empty text makes
             ' CDbl throw, and "0" gives Infinity.
-            LaborCost = CDbl(FormatNumber((SuppliesCost / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedLines = CDbl(FormatNumber((CountedChars / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fple = StringTable.GetString161() Then
 
-            LaborCost = CDbl(FormatNumber((MiscCost / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedLines = CDbl(FormatNumber((CountedCharsSp / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fple = StringTable.GetString155() Then
 
-            LaborCost = CDbl(FormatNumber((PartsCost / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedLines = CDbl(FormatNumber((CountedWords / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         End If
 
 
         Dim fplecp = GetText(cmbPageUnit)
         If fplecp = StringTable.GetString182() Then
 
-            TravelCost = CDbl(FormatNumber((SuppliesCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedPages = CDbl(FormatNumber((CountedChars / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fplecp = StringTable.GetString161() Then
 
-            TravelCost = CDbl(FormatNumber((MiscCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedPages = CDbl(FormatNumber((CountedCharsSp / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fplecp = StringTable.GetString155() Then
 
-            TravelCost = CDbl(FormatNumber((PartsCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedPages = CDbl(FormatNumber((CountedWords / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         ElseIf fplecp = StringTable.GetString187() Then
 
-            TravelCost = CDbl(FormatNumber((LaborCost / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
+            CountedPages = CDbl(FormatNumber((CountedLines / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
 
         End If
 
@@ -328,17 +328,17 @@ Partial Public Class MainForm
     Private Sub ReportFailure(ByVal s As String, ByVal mnss1 As String)
 
         If s = StringTable.GetString754() Then
-            SetSubItemText(lstWordFiles, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstWordFiles, _currentItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString755() Then
-            SetSubItemText(lstExcelFiles, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstExcelFiles, _currentItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString756() Then
-            SetSubItemText(lstPowerPointFiles, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstPowerPointFiles, _currentItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString757() Then
-            SetSubItemText(lstPublisherFiles, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstPublisherFiles, _currentItem.Name, 4, mnss1)
         ElseIf s = StringTable.GetString758() Then
-            SetSubItemText(lstPDFFiles, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstPDFFiles, _currentItem.Name, 4, mnss1)
         Else
-            SetSubItemText(lstOtherFiles, _selectedItem.Name, 4, mnss1)
+            SetSubItemText(lstOtherFiles, _currentItem.Name, 4, mnss1)
         End If
     End Sub
 

@@ -380,10 +380,10 @@ Partial Public Class MainForm
     ''' </summary>
     Public Sub ReleaseComObjects()
         Try
-            If _comObject IsNot Nothing Then
-                CallByName(_comObject, StringTable.GetString799(), CallType.Method, False)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(_comObject)
-                _comObject = Nothing
+            If _wordApp IsNot Nothing Then
+                CallByName(_wordApp, StringTable.GetString799(), CallType.Method, False)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(_wordApp)
+                _wordApp = Nothing
 
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
@@ -401,35 +401,35 @@ Partial Public Class MainForm
 
             End If
 
-            If _automationObject IsNot Nothing Then
-                CallByName(_automationObject, StringTable.GetString799(), CallType.Method)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(_automationObject)
-                _automationObject = Nothing
+            If _publisherApp IsNot Nothing Then
+                CallByName(_publisherApp, StringTable.GetString799(), CallType.Method)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(_publisherApp)
+                _publisherApp = Nothing
 
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
             End If
             ' This object gets an extra step: its StringTable.GetString866() property is set to
             ' False before the shared method is called.
-            If _cachedResult IsNot Nothing Then
-                CallByName(_cachedResult, StringTable.GetString866(), CallType.Let, False)
-                CallByName(_cachedResult, StringTable.GetString799(), CallType.Method)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(_cachedResult)
-                _cachedResult = Nothing
+            If _excelApp IsNot Nothing Then
+                CallByName(_excelApp, StringTable.GetString866(), CallType.Let, False)
+                CallByName(_excelApp, StringTable.GetString799(), CallType.Method)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(_excelApp)
+                _excelApp = Nothing
 
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
             End If
 
             ' This field is only dropped. It gets no method call and no ReleaseComObject.
-            If _cachedSettings IsNot Nothing Then
-                _cachedSettings = Nothing
+            If _pdfStripper IsNot Nothing Then
+                _pdfStripper = Nothing
             End If
 
-            If _cachedReport IsNot Nothing Then
-                CallByName(_cachedReport, StringTable.GetString799(), CallType.Method)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(_cachedReport)
-                _cachedReport = Nothing
+            If _powerPointApp IsNot Nothing Then
+                CallByName(_powerPointApp, StringTable.GetString799(), CallType.Method)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(_powerPointApp)
+                _powerPointApp = Nothing
 
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
@@ -612,6 +612,6 @@ Partial Public Class MainForm
         RemoveFailedOrEmptyRows()
     End Sub
 
-    Private _cachedReport As Object
+    Private _powerPointApp As Object
     Private _pendingState As Object
 End Class

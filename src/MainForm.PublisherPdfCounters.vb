@@ -3,64 +3,64 @@ Imports Automation
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private _automationObject As Object
+    Private _publisherApp As Object
 
-    Private Sub CountWords2()
+    Private Sub CountPublisherFile()
         ' The counts below only add onto the fields, so each file has to start from the state
-        ' ResetTotals leaves.
-        ResetTotals()
+        ' ResetFileCounts leaves.
+        ResetFileCounts()
         Try
             ' The automation object is created once and kept in the field, so later files reuse
             ' it. The property below is set only on that first creation.
-            If (_automationObject Is Nothing) Then
-                _automationObject = CreateObject(StringTable.GetString903(), StringTable.GetString37())
-                CallByName(CallByName(_automationObject, StringTable.GetString871(), CallType.Get), StringTable.GetString822(), CallType.Let, False)
+            If (_publisherApp Is Nothing) Then
+                _publisherApp = CreateObject(StringTable.GetString903(), StringTable.GetString37())
+                CallByName(CallByName(_publisherApp, StringTable.GetString871(), CallType.Get), StringTable.GetString822(), CallType.Let, False)
             End If
-            CallByName(_automationObject, StringTable.GetString824(), CallType.Method, _currentFile, True, False, 3)
-            Dim pageCount As Integer = CInt(CallByName(CallByName(CallByName(_automationObject, StringTable.GetString847(), CallType.Get), StringTable.GetString158(), CallType.Get), StringTable.GetString821(), CallType.Get))
+            CallByName(_publisherApp, StringTable.GetString824(), CallType.Method, _currentFile, True, False, 3)
+            Dim pageCount As Integer = CInt(CallByName(CallByName(CallByName(_publisherApp, StringTable.GetString847(), CallType.Get), StringTable.GetString158(), CallType.Get), StringTable.GetString821(), CallType.Get))
             For pageIndex As Integer = 1 To pageCount
-                Dim page As Object = CallByName(CallByName(_automationObject, StringTable.GetString847(), CallType.Get), StringTable.GetString158(), CallType.Get, pageIndex)
+                Dim page As Object = CallByName(CallByName(_publisherApp, StringTable.GetString847(), CallType.Get), StringTable.GetString158(), CallType.Get, pageIndex)
                 For Each shape As Object In CallByName(page, StringTable.GetString848(), CallType.Get)
                     ' Shape types 1 and 17 read their text through one property chain, and type 15
                     ' below through another. Other types add nothing.
                     If (CallByName(shape, StringTable.GetString853(), CallType.Get) = 1 Or CallByName(shape, StringTable.GetString853(), CallType.Get) = 17) Then
-                        PartsCost = PartsCost + Len(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get)) -
+                        CountedWords = CountedWords + Len(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get)) -
                             Len(Replace(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37())) + 1
-                        SuppliesCost = SuppliesCost + Len(Replace(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
-                        MiscCost = MiscCost + Len(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get))
+                        CountedChars = CountedChars + Len(Replace(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
+                        CountedCharsSp = CountedCharsSp + Len(CallByName(CallByName(CallByName(shape, StringTable.GetString849(), CallType.Get), StringTable.GetString851(), CallType.Get), StringTable.GetString855(), CallType.Get))
                     End If
                     If (CallByName(shape, StringTable.GetString853(), CallType.Get) = 15) Then
-                        PartsCost = PartsCost + Len(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get)) -
+                        CountedWords = CountedWords + Len(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get)) -
                             Len(Replace(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37())) + 1
-                        SuppliesCost = SuppliesCost + Len(Replace(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
-                        MiscCost = MiscCost + Len(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get))
+                        CountedChars = CountedChars + Len(Replace(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get), StringTable.GetString856(), StringTable.GetString37()))
+                        CountedCharsSp = CountedCharsSp + Len(CallByName(CallByName(shape, StringTable.GetString854(), CallType.Get), StringTable.GetString855(), CallType.Get))
                     End If
                 Next
             Next
             ' These run only after every page has been summed, so they see the whole file's
             ' totals.
-            ComputeRates()
-            ProcessRates(StringTable.GetString757())
-            CallByName(CallByName(_automationObject, StringTable.GetString847(), CallType.Get), StringTable.GetString79(), CallType.Method)
+            ComputeLinesAndPages()
+            AddCountsToTotals(StringTable.GetString757())
+            CallByName(CallByName(_publisherApp, StringTable.GetString847(), CallType.Get), StringTable.GetString79(), CallType.Method)
         Catch ex As Exception
             ' Errors go to column 4 of the selected row. _hasError is set so the caller can tell
             ' the file failed.
-            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _currentItem.SubItems(4), ex.Message)
             _hasError = True
             ' A publication that was opened is closed here too, so it does not stay open in the
             ' reused automation object.
             Try
-                CallByName(CallByName(_automationObject, StringTable.GetString847(), CallType.Get), StringTable.GetString79(), CallType.Method)
+                CallByName(CallByName(_publisherApp, StringTable.GetString847(), CallType.Get), StringTable.GetString79(), CallType.Method)
             Catch
             End Try
         End Try
     End Sub
 
-    Private Sub ExtractPdfText(ByRef stripper As Object)
+    Private Sub CountPdfFile(ByRef stripper As Object)
         Dim text As String = StringTable.GetString37()
         Dim document As org.pdfbox.pdmodel.PDDocument = Nothing
 
-        ResetTotals()
+        ResetFileCounts()
         Try
             document = org.pdfbox.pdmodel.PDDocument.load(_currentFile)
             Dim pageCount As Integer = document.getNumberOfPages()
@@ -86,16 +86,16 @@ Partial Public Class MainForm
                 ' The word count is the text length minus its length without the separator, plus
                 ' one per batch. With a one-character separator, "a b c" gives 5 − 3 + 1 = 3.
                 ' Empty text still adds one.
-                PartsCost = PartsCost + Len(text) - Len(Replace(text, StringTable.GetString856(), StringTable.GetString37())) + 1
-                ' This is the character count without separators, while MiscCost below counts
+                CountedWords = CountedWords + Len(text) - Len(Replace(text, StringTable.GetString856(), StringTable.GetString37())) + 1
+                ' This is the character count without separators, while CountedCharsSp below counts
                 ' every character.
-                SuppliesCost = SuppliesCost + Len(Replace(text, StringTable.GetString856(), StringTable.GetString37()))
-                MiscCost = MiscCost + Len(text)
+                CountedChars = CountedChars + Len(Replace(text, StringTable.GetString856(), StringTable.GetString37()))
+                CountedCharsSp = CountedCharsSp + Len(text)
             End While
-            ComputeRates()
-            ProcessRates(StringTable.GetString758())
+            ComputeLinesAndPages()
+            AddCountsToTotals(StringTable.GetString758())
         Catch ex As Exception
-            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _currentItem.SubItems(4), ex.Message)
             _hasError = True
         Finally
             ' The loaded document is closed whether the count succeeded or failed.
@@ -129,18 +129,18 @@ Partial Public Class MainForm
         Dim mode As String = GetText(cmbRatingUnit)
         Try
             ' The mode order must match RecalculateRow, with each field lining up with its column
-            ' there: PartsCost→2, SuppliesCost→6, MiscCost→8, LaborCost→3, TravelCost→5.
+            ' there: CountedWords→2, CountedChars→6, CountedCharsSp→8, CountedLines→3, CountedPages→5.
             Select Case mode
                 Case StringTable.GetString155()
-                    SetSubItemValue(listView, key, 7, CStr(PartsCost * txtRate.Text))
+                    SetSubItemValue(listView, key, 7, CStr(CountedWords * txtRate.Text))
                 Case StringTable.GetString182()
-                    SetSubItemValue(listView, key, 7, CStr(SuppliesCost * txtRate.Text))
+                    SetSubItemValue(listView, key, 7, CStr(CountedChars * txtRate.Text))
                 Case StringTable.GetString183()
-                    SetSubItemValue(listView, key, 7, CStr(MiscCost * txtRate.Text))
+                    SetSubItemValue(listView, key, 7, CStr(CountedCharsSp * txtRate.Text))
                 Case StringTable.GetString156()
-                    SetSubItemValue(listView, key, 7, CStr(LaborCost * txtRate.Text))
+                    SetSubItemValue(listView, key, 7, CStr(CountedLines * txtRate.Text))
                 Case StringTable.GetString158()
-                    SetSubItemValue(listView, key, 7, CStr(TravelCost * txtRate.Text))
+                    SetSubItemValue(listView, key, 7, CStr(CountedPages * txtRate.Text))
             End Select
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -6,144 +6,144 @@ Partial Public Class MainForm
 
 	'Set variables
 	''' <summary>
-	''' Adds the current cost fields to the selected row, to the overall total labels and to one
-	''' rate category's list and totals. Each call adds again, so running it twice for one row
+	''' Adds the current count fields to the current row, to the overall total labels and to one
+	''' file type's list and totals. Each call adds again, so running it twice for one row
 	''' counts that row twice.
 	''' </summary>
-	Private Sub ProcessRates(ByVal rateName As String)
+	Private Sub AddCountsToTotals(ByVal typeKey As String)
 
-		' Each matching branch below clears this, so lstOtherFiles gets the row only when rateName
+		' Each matching branch below clears this, so lstOtherFiles gets the row only when typeKey
 		' matches none of the five names.
 		Dim useDefault As Boolean = True
 		Dim rowTotal As Double = 0.0
 		Try
-			' Each cost goes into the row's own cell first, then onto the running total label.
+			' Each count goes into the row's own cell first, then onto the running total label.
 			' CDbl throws if a label does not hold a number.
-			SetCellValue(lblWords, _selectedItem.SubItems(2), CStr(Me.PartsCost))
-			SetCellValue(lblWords, lblWords, CStr(Me.PartsCost + CDbl(lblWords.Text)))
-			SetCellValue(lblLines, _selectedItem.SubItems(3), CStr(Me.LaborCost))
-			SetCellValue(lblLines, lblLines, CStr(Me.LaborCost + CDbl(lblLines.Text)))
-			SetCellValue(lblPages, _selectedItem.SubItems(5), CStr(Me.TravelCost))
-			SetCellValue(lblPages, lblPages, CStr(Me.TravelCost + CDbl(lblPages.Text)))
-			SetCellValue(lblChars, _selectedItem.SubItems(6), CStr(Me.SuppliesCost))
-			SetCellValue(lblChars, lblChars, CStr(Me.SuppliesCost + CDbl(lblChars.Text)))
-			SetCellValue(lblCharsSp, _selectedItem.SubItems(8), CStr(Me.MiscCost))
-			SetCellValue(lblCharsSp, lblCharsSp, CStr(Me.MiscCost + CDbl(lblCharsSp.Text)))
+			SetCellValue(lblWords, _currentItem.SubItems(2), CStr(Me.CountedWords))
+			SetCellValue(lblWords, lblWords, CStr(Me.CountedWords + CDbl(lblWords.Text)))
+			SetCellValue(lblLines, _currentItem.SubItems(3), CStr(Me.CountedLines))
+			SetCellValue(lblLines, lblLines, CStr(Me.CountedLines + CDbl(lblLines.Text)))
+			SetCellValue(lblPages, _currentItem.SubItems(5), CStr(Me.CountedPages))
+			SetCellValue(lblPages, lblPages, CStr(Me.CountedPages + CDbl(lblPages.Text)))
+			SetCellValue(lblChars, _currentItem.SubItems(6), CStr(Me.CountedChars))
+			SetCellValue(lblChars, lblChars, CStr(Me.CountedChars + CDbl(lblChars.Text)))
+			SetCellValue(lblCharsSp, _currentItem.SubItems(8), CStr(Me.CountedCharsSp))
+			SetCellValue(lblCharsSp, lblCharsSp, CStr(Me.CountedCharsSp + CDbl(lblCharsSp.Text)))
 			' The total in SubItems(7) is read only after RecalculateRow, so rowTotal is the value
 			' after that call.
-			RecalculateRow(_selectedItem)
-			SetCellValue(lblAmount, lblAmount, CStr(CDbl(_selectedItem.SubItems(7).Text) + CDbl(lblAmount.Text)))
+			RecalculateRow(_currentItem)
+			SetCellValue(lblAmount, lblAmount, CStr(CDbl(_currentItem.SubItems(7).Text) + CDbl(lblAmount.Text)))
 			' Captured once so the category total below adds the same number as the overall total.
-			rowTotal = CDbl(_selectedItem.SubItems(7).Text)
+			rowTotal = CDbl(_currentItem.SubItems(7).Text)
 
-			' Category lists find their row by the selected item's Name. Columns 2, 3, 5, 6 and 8
-			' hold parts, labor, travel, supplies and misc, and column 4 takes a text value.
-			Dim itemName As String = _selectedItem.Name
-			If rateName = StringTable.GetString754() Then
-				SetSubItemValue(lstWordFiles, itemName, 2, Me.PartsCost)
-				SetSubItemValue(lstWordFiles, itemName, 3, Me.LaborCost)
-				SetSubItemValue(lstWordFiles, itemName, 5, Me.TravelCost)
-				SetSubItemValue(lstWordFiles, itemName, 6, Me.SuppliesCost)
-				SetSubItemValue(lstWordFiles, itemName, 8, Me.MiscCost)
+			' Type lists find their row by the current item's Name. Columns 2, 3, 5, 6 and 8
+			' hold words, lines, pages, characters and with spaces, and column 4 takes a text value.
+			Dim itemName As String = _currentItem.Name
+			If typeKey = StringTable.GetString754() Then
+				SetSubItemValue(lstWordFiles, itemName, 2, Me.CountedWords)
+				SetSubItemValue(lstWordFiles, itemName, 3, Me.CountedLines)
+				SetSubItemValue(lstWordFiles, itemName, 5, Me.CountedPages)
+				SetSubItemValue(lstWordFiles, itemName, 6, Me.CountedChars)
+				SetSubItemValue(lstWordFiles, itemName, 8, Me.CountedCharsSp)
 				UpdateTotalColumn(lstWordFiles, itemName)
 
 				' A failure setting the column 4 text is ignored so the category totals still
 				' update.
 				Try : SetSubItemText(lstWordFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
-				SetCellValue(lblWordsDoc, lblWordsDoc, CStr(Me.PartsCost + CDbl(lblWordsDoc.Text)))
-				SetCellValue(lblLinesDoc, lblLinesDoc, CStr(Me.LaborCost + CDbl(lblLinesDoc.Text)))
-				SetCellValue(lblPagesDoc, lblPagesDoc, CStr(Me.TravelCost + CDbl(lblPagesDoc.Text)))
-				SetCellValue(lblCharactersDoc, lblCharactersDoc, CStr(Me.SuppliesCost + CDbl(lblCharactersDoc.Text)))
-				SetCellValue(lblCharsSpDoc, lblCharsSpDoc, CStr(Me.MiscCost + CDbl(lblCharsSpDoc.Text)))
+				SetCellValue(lblWordsDoc, lblWordsDoc, CStr(Me.CountedWords + CDbl(lblWordsDoc.Text)))
+				SetCellValue(lblLinesDoc, lblLinesDoc, CStr(Me.CountedLines + CDbl(lblLinesDoc.Text)))
+				SetCellValue(lblPagesDoc, lblPagesDoc, CStr(Me.CountedPages + CDbl(lblPagesDoc.Text)))
+				SetCellValue(lblCharactersDoc, lblCharactersDoc, CStr(Me.CountedChars + CDbl(lblCharactersDoc.Text)))
+				SetCellValue(lblCharsSpDoc, lblCharsSpDoc, CStr(Me.CountedCharsSp + CDbl(lblCharsSpDoc.Text)))
 				SetCellValue(lblAmountDoc, lblAmountDoc, CStr(rowTotal + CDbl(lblAmountDoc.Text)))
 				useDefault = False
 			End If
 
-			If rateName = StringTable.GetString755() Then
-				SetSubItemValue(lstExcelFiles, itemName, 2, Me.PartsCost)
-				SetSubItemValue(lstExcelFiles, itemName, 3, Me.LaborCost)
-				SetSubItemValue(lstExcelFiles, itemName, 5, Me.TravelCost)
-				SetSubItemValue(lstExcelFiles, itemName, 6, Me.SuppliesCost)
-				SetSubItemValue(lstExcelFiles, itemName, 8, Me.MiscCost)
+			If typeKey = StringTable.GetString755() Then
+				SetSubItemValue(lstExcelFiles, itemName, 2, Me.CountedWords)
+				SetSubItemValue(lstExcelFiles, itemName, 3, Me.CountedLines)
+				SetSubItemValue(lstExcelFiles, itemName, 5, Me.CountedPages)
+				SetSubItemValue(lstExcelFiles, itemName, 6, Me.CountedChars)
+				SetSubItemValue(lstExcelFiles, itemName, 8, Me.CountedCharsSp)
 				UpdateTotalColumn(lstExcelFiles, itemName)
 
 				Try : SetSubItemText(lstExcelFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
-				SetCellValue(lblWordsXls, lblWordsXls, CStr(Me.PartsCost + CDbl(lblWordsXls.Text)))
-				SetCellValue(lblLinesXls, lblLinesXls, CStr(Me.LaborCost + CDbl(lblLinesXls.Text)))
-				SetCellValue(lblPagesXls, lblPagesXls, CStr(Me.TravelCost + CDbl(lblPagesXls.Text)))
-				SetCellValue(lblCharsXls, lblCharsXls, CStr(Me.SuppliesCost + CDbl(lblCharsXls.Text)))
-				SetCellValue(lblCharsSpXls, lblCharsSpXls, CStr(Me.MiscCost + CDbl(lblCharsSpXls.Text)))
+				SetCellValue(lblWordsXls, lblWordsXls, CStr(Me.CountedWords + CDbl(lblWordsXls.Text)))
+				SetCellValue(lblLinesXls, lblLinesXls, CStr(Me.CountedLines + CDbl(lblLinesXls.Text)))
+				SetCellValue(lblPagesXls, lblPagesXls, CStr(Me.CountedPages + CDbl(lblPagesXls.Text)))
+				SetCellValue(lblCharsXls, lblCharsXls, CStr(Me.CountedChars + CDbl(lblCharsXls.Text)))
+				SetCellValue(lblCharsSpXls, lblCharsSpXls, CStr(Me.CountedCharsSp + CDbl(lblCharsSpXls.Text)))
 				SetCellValue(lblAmountXls, lblAmountXls, CStr(rowTotal + CDbl(lblAmountXls.Text)))
 				useDefault = False
 			End If
 
-			If rateName = StringTable.GetString756() Then
-				SetSubItemValue(lstPowerPointFiles, itemName, 2, Me.PartsCost)
-				SetSubItemValue(lstPowerPointFiles, itemName, 3, Me.LaborCost)
-				SetSubItemValue(lstPowerPointFiles, itemName, 5, Me.TravelCost)
-				SetSubItemValue(lstPowerPointFiles, itemName, 6, Me.SuppliesCost)
-				SetSubItemValue(lstPowerPointFiles, itemName, 8, Me.MiscCost)
+			If typeKey = StringTable.GetString756() Then
+				SetSubItemValue(lstPowerPointFiles, itemName, 2, Me.CountedWords)
+				SetSubItemValue(lstPowerPointFiles, itemName, 3, Me.CountedLines)
+				SetSubItemValue(lstPowerPointFiles, itemName, 5, Me.CountedPages)
+				SetSubItemValue(lstPowerPointFiles, itemName, 6, Me.CountedChars)
+				SetSubItemValue(lstPowerPointFiles, itemName, 8, Me.CountedCharsSp)
 				UpdateTotalColumn(lstPowerPointFiles, itemName)
 
 				Try : SetSubItemText(lstPowerPointFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
-				SetCellValue(lblWordsPpt, lblWordsPpt, CStr(Me.PartsCost + CDbl(lblWordsPpt.Text)))
-				SetCellValue(lblWordsPpt, lblLinesPpt, CStr(Me.LaborCost + CDbl(lblLinesPpt.Text)))
-				SetCellValue(lblWordsPpt, lblPagesPpt, CStr(Me.TravelCost + CDbl(lblPagesPpt.Text)))
-				SetCellValue(lblWordsPpt, lblCharsPpt, CStr(Me.SuppliesCost + CDbl(lblCharsPpt.Text)))
-				SetCellValue(lblWordsPpt, lblCharsSpPpt, CStr(Me.MiscCost + CDbl(lblCharsSpPpt.Text)))
+				SetCellValue(lblWordsPpt, lblWordsPpt, CStr(Me.CountedWords + CDbl(lblWordsPpt.Text)))
+				SetCellValue(lblWordsPpt, lblLinesPpt, CStr(Me.CountedLines + CDbl(lblLinesPpt.Text)))
+				SetCellValue(lblWordsPpt, lblPagesPpt, CStr(Me.CountedPages + CDbl(lblPagesPpt.Text)))
+				SetCellValue(lblWordsPpt, lblCharsPpt, CStr(Me.CountedChars + CDbl(lblCharsPpt.Text)))
+				SetCellValue(lblWordsPpt, lblCharsSpPpt, CStr(Me.CountedCharsSp + CDbl(lblCharsSpPpt.Text)))
 				SetCellValue(lblWordsPpt, lblAmountPpt, CStr(rowTotal + CDbl(lblAmountPpt.Text)))
 				useDefault = False
 			End If
 
-			If rateName = StringTable.GetString757() Then
-				SetSubItemValue(lstPublisherFiles, itemName, 2, Me.PartsCost)
-				SetSubItemValue(lstPublisherFiles, itemName, 3, Me.LaborCost)
-				SetSubItemValue(lstPublisherFiles, itemName, 5, Me.TravelCost)
-				SetSubItemValue(lstPublisherFiles, itemName, 6, Me.SuppliesCost)
-				SetSubItemValue(lstPublisherFiles, itemName, 8, Me.MiscCost)
+			If typeKey = StringTable.GetString757() Then
+				SetSubItemValue(lstPublisherFiles, itemName, 2, Me.CountedWords)
+				SetSubItemValue(lstPublisherFiles, itemName, 3, Me.CountedLines)
+				SetSubItemValue(lstPublisherFiles, itemName, 5, Me.CountedPages)
+				SetSubItemValue(lstPublisherFiles, itemName, 6, Me.CountedChars)
+				SetSubItemValue(lstPublisherFiles, itemName, 8, Me.CountedCharsSp)
 				UpdateTotalColumn(lstPublisherFiles, itemName)
 
 				Try : SetSubItemText(lstPublisherFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
-				SetCellValue(lblWordsPub, lblWordsPub, CStr(Me.PartsCost + CDbl(lblWordsPub.Text)))
-				SetCellValue(lblWordsPub, lblLinesPub, CStr(Me.LaborCost + CDbl(lblLinesPub.Text)))
-				SetCellValue(lblWordsPub, lblPagesPub, CStr(Me.TravelCost + CDbl(lblPagesPub.Text)))
-				SetCellValue(lblWordsPub, lblCharsPub, CStr(Me.SuppliesCost + CDbl(lblCharsPub.Text)))
-				SetCellValue(lblWordsPub, lblCharsSpPub, CStr(Me.MiscCost + CDbl(lblCharsSpPub.Text)))
+				SetCellValue(lblWordsPub, lblWordsPub, CStr(Me.CountedWords + CDbl(lblWordsPub.Text)))
+				SetCellValue(lblWordsPub, lblLinesPub, CStr(Me.CountedLines + CDbl(lblLinesPub.Text)))
+				SetCellValue(lblWordsPub, lblPagesPub, CStr(Me.CountedPages + CDbl(lblPagesPub.Text)))
+				SetCellValue(lblWordsPub, lblCharsPub, CStr(Me.CountedChars + CDbl(lblCharsPub.Text)))
+				SetCellValue(lblWordsPub, lblCharsSpPub, CStr(Me.CountedCharsSp + CDbl(lblCharsSpPub.Text)))
 				SetCellValue(lblWordsPub, lblAmountPub, CStr(rowTotal + CDbl(lblAmountPub.Text)))
 				useDefault = False
 			End If
 
-			If rateName = StringTable.GetString758() Then
-				SetSubItemValue(lstPDFFiles, itemName, 2, Me.PartsCost)
-				SetSubItemValue(lstPDFFiles, itemName, 3, Me.LaborCost)
-				SetSubItemValue(lstPDFFiles, itemName, 5, Me.TravelCost)
-				SetSubItemValue(lstPDFFiles, itemName, 6, Me.SuppliesCost)
-				SetSubItemValue(lstPDFFiles, itemName, 8, Me.MiscCost)
+			If typeKey = StringTable.GetString758() Then
+				SetSubItemValue(lstPDFFiles, itemName, 2, Me.CountedWords)
+				SetSubItemValue(lstPDFFiles, itemName, 3, Me.CountedLines)
+				SetSubItemValue(lstPDFFiles, itemName, 5, Me.CountedPages)
+				SetSubItemValue(lstPDFFiles, itemName, 6, Me.CountedChars)
+				SetSubItemValue(lstPDFFiles, itemName, 8, Me.CountedCharsSp)
 				UpdateTotalColumn(lstPDFFiles, itemName)
 
 				Try : SetSubItemText(lstPDFFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
-				SetCellValue(lblWordsPdf, lblWordsPdf, CStr(Me.PartsCost + CDbl(lblWordsPdf.Text)))
-				SetCellValue(lblLinesPdf, lblLinesPdf, CStr(Me.LaborCost + CDbl(lblLinesPdf.Text)))
-				SetCellValue(lblPagesPdf, lblPagesPdf, CStr(Me.TravelCost + CDbl(lblPagesPdf.Text)))
-				SetCellValue(lblCharsPdf, lblCharsPdf, CStr(Me.SuppliesCost + CDbl(lblCharsPdf.Text)))
-				SetCellValue(lblCharsSpPdf, lblCharsSpPdf, CStr(Me.MiscCost + CDbl(lblCharsSpPdf.Text)))
+				SetCellValue(lblWordsPdf, lblWordsPdf, CStr(Me.CountedWords + CDbl(lblWordsPdf.Text)))
+				SetCellValue(lblLinesPdf, lblLinesPdf, CStr(Me.CountedLines + CDbl(lblLinesPdf.Text)))
+				SetCellValue(lblPagesPdf, lblPagesPdf, CStr(Me.CountedPages + CDbl(lblPagesPdf.Text)))
+				SetCellValue(lblCharsPdf, lblCharsPdf, CStr(Me.CountedChars + CDbl(lblCharsPdf.Text)))
+				SetCellValue(lblCharsSpPdf, lblCharsSpPdf, CStr(Me.CountedCharsSp + CDbl(lblCharsSpPdf.Text)))
 				SetCellValue(lblAmountPdf, lblAmountPdf, CStr(rowTotal + CDbl(lblAmountPdf.Text)))
 				useDefault = False
 				End If
 				If useDefault = True Then
-					SetSubItemValue(lstOtherFiles, itemName, 2, Me.PartsCost)
-					SetSubItemValue(lstOtherFiles, itemName, 3, Me.LaborCost)
-					SetSubItemValue(lstOtherFiles, itemName, 5, Me.TravelCost)
-					SetSubItemValue(lstOtherFiles, itemName, 6, Me.SuppliesCost)
-					SetSubItemValue(lstOtherFiles, itemName, 8, Me.MiscCost)
+					SetSubItemValue(lstOtherFiles, itemName, 2, Me.CountedWords)
+					SetSubItemValue(lstOtherFiles, itemName, 3, Me.CountedLines)
+					SetSubItemValue(lstOtherFiles, itemName, 5, Me.CountedPages)
+					SetSubItemValue(lstOtherFiles, itemName, 6, Me.CountedChars)
+					SetSubItemValue(lstOtherFiles, itemName, 8, Me.CountedCharsSp)
 					UpdateTotalColumn(lstOtherFiles, itemName)
 
 					Try : SetSubItemText(lstOtherFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
-					SetCellValue(lblWordsOther, lblWordsOther, CStr(Me.PartsCost + CDbl(lblWordsOther.Text)))
-					SetCellValue(lblLinesOther, lblLinesOther, CStr(Me.LaborCost + CDbl(lblLinesOther.Text)))
-					SetCellValue(lblPagesOther, lblPagesOther, CStr(Me.TravelCost + CDbl(lblPagesOther.Text)))
-					SetCellValue(lblCharsOther, lblCharsOther, CStr(Me.SuppliesCost + CDbl(lblCharsOther.Text)))
-					SetCellValue(lblCharsSpOther, lblCharsSpOther, CStr(Me.MiscCost + CDbl(lblCharsSpOther.Text)))
+					SetCellValue(lblWordsOther, lblWordsOther, CStr(Me.CountedWords + CDbl(lblWordsOther.Text)))
+					SetCellValue(lblLinesOther, lblLinesOther, CStr(Me.CountedLines + CDbl(lblLinesOther.Text)))
+					SetCellValue(lblPagesOther, lblPagesOther, CStr(Me.CountedPages + CDbl(lblPagesOther.Text)))
+					SetCellValue(lblCharsOther, lblCharsOther, CStr(Me.CountedChars + CDbl(lblCharsOther.Text)))
+					SetCellValue(lblCharsSpOther, lblCharsSpOther, CStr(Me.CountedCharsSp + CDbl(lblCharsSpOther.Text)))
 					SetCellValue(lblAmountOther, lblAmountOther, CStr(rowTotal + CDbl(lblAmountOther.Text)))
 
 				End If
@@ -157,13 +157,13 @@ Partial Public Class MainForm
 
 	End Sub
 
-	Private Sub ResetTotals()
+	Private Sub ResetFileCounts()
 		'Set variables to 0.0
-		Me.PartsCost = 0.0
-		Me.LaborCost = 0.0
-		Me.TravelCost = 0.0
-		Me.SuppliesCost = 0.0
-		Me.MiscCost = 0.0
+		Me.CountedWords = 0.0
+		Me.CountedLines = 0.0
+		Me.CountedPages = 0.0
+		Me.CountedChars = 0.0
+		Me.CountedCharsSp = 0.0
 	End Sub
 
 	Public Sub ShowReportPanel()

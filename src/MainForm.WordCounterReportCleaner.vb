@@ -9,17 +9,17 @@ Partial Public Class MainForm
     ''' footnotes, endnotes and comments only when their Word option is checked. A story that the
     ''' document lacks adds nothing.
     ''' </summary>
-    Private Sub ConvertCurrentFile()
+    Private Sub CountWordFile()
         Dim doc As Object = Nothing
-        ResetTotals()
+        ResetFileCounts()
         Try
             ' Created once and reused for later files, like the other counters' objects.
-            If _comObject Is Nothing Then
-                _comObject = CreateObject(StringTable.GetString798(), StringTable.GetString37())
-                CallByName(_comObject, StringTable.GetString822(), CallType.Let, False)
+            If _wordApp Is Nothing Then
+                _wordApp = CreateObject(StringTable.GetString798(), StringTable.GetString37())
+                CallByName(_wordApp, StringTable.GetString822(), CallType.Let, False)
             End If
             ' FileName, ConfirmConversions, ReadOnly.
-            doc = CallByName(CallByName(_comObject, "Documents", CallType.Get), StringTable.GetString824(), CallType.Method, _currentFile, False, True)
+            doc = CallByName(CallByName(_wordApp, "Documents", CallType.Get), StringTable.GetString824(), CallType.Method, _currentFile, False, True)
 
             ' Word's story types: 1 main text, 5 text frames, 6 7 10 headers (even, primary, first
             ' page), 8 9 11 footers (even, primary, first page), 2 footnotes, 3 endnotes, 4 comments.
@@ -35,19 +35,19 @@ Partial Public Class MainForm
                 AddStoryCounts(ReadStoryText(doc, storyType))
             Next
 
-            ComputeRates()
-            ' _currentDirectory is the file's key: .do lands in the Word list, anything else that
+            ComputeLinesAndPages()
+            ' _currentTypeKey is the file's key: .do lands in the Word list, anything else that
             ' comes here (no other counter takes it) lands in Other.
-            ProcessRates(_currentDirectory)
+            AddCountsToTotals(_currentTypeKey)
 
             CallByName(doc, StringTable.GetString79(), CallType.Method, False)
             doc = Nothing
         Catch ex As Exception
             ' Error text to column 4 of the row, as the sibling counters do.
-            SetCellValue(lstFiles, _selectedItem.SubItems(4), ex.Message)
+            SetCellValue(lstFiles, _currentItem.SubItems(4), ex.Message)
             _hasError = True
             ' The type list's row gets the message too; a failure here must not hide the first one.
-            Try : ReportFailure(_currentDirectory, ex.Message) : Catch ex2 As Exception : End Try
+            Try : ReportFailure(_currentTypeKey, ex.Message) : Catch ex2 As Exception : End Try
             ' A document left open by a failure after Open is closed without saving.
             If doc IsNot Nothing Then
                 Try : CallByName(doc, StringTable.GetString79(), CallType.Method, False) : Catch ex3 As Exception : End Try
@@ -67,8 +67,8 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Adds one text to the totals: PartsCost words, SuppliesCost characters without spaces,
-    ''' MiscCost characters with spaces. Paragraph marks, line feeds, tabs, Chr(160) and Word's other
+    ''' Adds one text to the totals: CountedWords words, CountedChars characters without spaces,
+    ''' CountedCharsSp characters with spaces. Paragraph marks, line feeds, tabs, Chr(160) and Word's other
     ''' control marks (cell ends, breaks) become the separator first. Runs of separators make no extra
     ''' words; the separators at both ends are not counted.
     ''' </summary>
@@ -77,9 +77,9 @@ Partial Public Class MainForm
         Dim separator As String = StringTable.GetString856()
         Dim sepChar As Char = CChar(separator)
         Dim normal As String = New String(text.Select(Function(c) If(Char.IsControl(c) OrElse c = ChrW(160), sepChar, c)).ToArray()).Trim(sepChar)
-        PartsCost += normal.Split(New String() {separator}, StringSplitOptions.RemoveEmptyEntries).Length
-        SuppliesCost += Len(Replace(normal, separator, StringTable.GetString37()))
-        MiscCost += Len(normal)
+        CountedWords += normal.Split(New String() {separator}, StringSplitOptions.RemoveEmptyEntries).Length
+        CountedChars += Len(Replace(normal, separator, StringTable.GetString37()))
+        CountedCharsSp += Len(normal)
     End Sub
 
     ''' <summary>

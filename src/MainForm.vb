@@ -14,8 +14,8 @@ Partial Public Class MainForm
     Dim _hasError As Boolean = False
     Dim _cancelRequested As Boolean = False
     Dim _currentFile As String = Automation.StringTable.GetString37()
-    Dim _currentDirectory As String = Automation.StringTable.GetString37()
-    Dim _selectedItem As ListViewItem = Nothing
+    Dim _currentTypeKey As String = Automation.StringTable.GetString37()
+    Dim _currentItem As ListViewItem = Nothing
     Dim _lastResult As String = Automation.StringTable.GetString151()
     Dim _errorCount As Integer = 0
     Dim _footerText As String = Automation.StringTable.GetString37()
