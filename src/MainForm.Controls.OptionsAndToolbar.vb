@@ -45,7 +45,7 @@ Partial Class MainForm
     ''' <summary>
     ''' Private like the document-part boxes above, so it is reachable only from within MainForm.
     ''' </summary>
-    Private WithEvents checkBox1 As System.Windows.Forms.CheckBox
+    Private WithEvents chkExcelShapes As System.Windows.Forms.CheckBox
     Friend WithEvents groupBox3 As System.Windows.Forms.GroupBox
     Friend WithEvents chkAllowResizing As System.Windows.Forms.CheckBox
     Friend WithEvents chkAllSorting As System.Windows.Forms.CheckBox

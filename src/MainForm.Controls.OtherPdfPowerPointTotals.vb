@@ -26,7 +26,7 @@ Partial Class MainForm
     Friend WithEvents label46 As Label
     Friend WithEvents panel1 As Panel
     Friend WithEvents btnExitCancel As Button
-    Friend WithEvents button12 As Button
+    Friend WithEvents btnExit As Button
     Friend WithEvents panel55 As Panel
     Friend WithEvents label47 As Label
     Friend WithEvents cmdRefreshAmount As Button

@@ -195,9 +195,9 @@ Partial Class MainForm
         chkComment = New CheckBox() With {.Text = "Comments", .Location = New Point(136, 66), .Size = New Size(120, 22)}
         groupBox2.Controls.AddRange(New Control() {chkTextFrame, chkHeader, chkFooter, chkFootNote, chkEndNote, chkComment})
         groupBox3 = New GroupBox() With {.Text = "Excel and PowerPoint: count also", .Location = New Point(6, 104), .Size = New Size(262, 72)}
-        checkBox1 = New CheckBox() With {.Text = "Excel: text in shapes", .Location = New Point(10, 18), .Size = New Size(246, 22)}
+        chkExcelShapes = New CheckBox() With {.Text = "Excel: text in shapes", .Location = New Point(10, 18), .Size = New Size(246, 22)}
         chkOtherSlides = New CheckBox() With {.Text = "PowerPoint: masters and notes", .Location = New Point(10, 42), .Size = New Size(246, 22)}
-        groupBox3.Controls.AddRange(New Control() {checkBox1, chkOtherSlides})
+        groupBox3.Controls.AddRange(New Control() {chkExcelShapes, chkOtherSlides})
         groupBox4 = New GroupBox() With {.Text = "General", .Location = New Point(274, 4), .Size = New Size(250, 120)}
         chkAuto = New CheckBox() With {.Text = "Count right after adding", .Location = New Point(10, 18), .Size = New Size(234, 22)}
         chkAllSorting = New CheckBox() With {.Text = "Sort by clicking a column", .Checked = True, .Location = New Point(10, 42), .Size = New Size(234, 22)}
@@ -281,11 +281,11 @@ Partial Class MainForm
 
         panelExit = NewOverlay(250, 250)
         btnExitCancel = New Button() With {.Text = "Cancel", .Location = New Point(20, 190), .Size = New Size(95, 30)}
-        button12 = New Button() With {.Text = "Exit", .Location = New Point(133, 190), .Size = New Size(95, 30)}
+        btnExit = New Button() With {.Text = "Exit", .Location = New Point(133, 190), .Size = New Size(95, 30)}
         Dim lblExitQuestion As Label = Caption("Exit the word counter now?", 10, 50, 228)
         lblExitQuestion.Size = New Size(228, 100)
         lblExitQuestion.TextAlign = ContentAlignment.MiddleCenter
-        panelExit.Controls.AddRange(New Control() {Title("Exit", 250), lblExitQuestion, btnExitCancel, button12})
+        panelExit.Controls.AddRange(New Control() {Title("Exit", 250), lblExitQuestion, btnExitCancel, btnExit})
 
         panelRC = NewOverlay(300, 250)
         optRemoveErrorRC = New RadioButton() With {.Text = "Rows whose count failed", .Checked = True, .Location = New Point(20, 68), .Size = New Size(260, 22)}
@@ -387,7 +387,7 @@ Partial Class MainForm
                                           End Sub
         AddHandler cmdStop.Click, AddressOf ConfirmStop
         AddHandler btnExitCancel.Click, AddressOf HideExitPanelAndEnable
-        AddHandler button12.Click, AddressOf KillCurrentProcess
+        AddHandler btnExit.Click, AddressOf KillCurrentProcess
         AddHandler btnCloseStats1.Click, AddressOf HideSummaryAndEnable
         AddHandler btnExportStats1.Click, AddressOf OnExportStatisticsClick
         AddHandler btnClean.Click, AddressOf OnCleanClick

@@ -73,7 +73,7 @@ Partial Public Class MainForm
             CountedChars = CountedChars + CallByName(CallByName(_excelApp, StringTable.GetString874(), CallType.Get), StringTable.GetString878(), CallType.Get, StringTable.GetString884() & sheetRange & StringTable.GetString885())
             CountedCharsSp = CountedCharsSp + CallByName(CallByName(_excelApp, StringTable.GetString874(), CallType.Get), StringTable.GetString878(), CallType.Get, StringTable.GetString886() & sheetRange & StringTable.GetString887())
             ' Shape text is counted only when the box is checked.
-            If checkBox1.Checked Then
+            If chkExcelShapes.Checked Then
                 For Each element In CallByName(CallByName(_excelApp, StringTable.GetString874(), CallType.Get), StringTable.GetString848(), CallType.Get)
                     ' Only shapes of type 1 or 17 carry text read this way. Each such shape adds
                     ' one to the word count on top of the separator-based difference.
