@@ -84,22 +84,22 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub SetButtonsEnabled(ByVal asp As Boolean)
-        btnStartCounting.Enabled = asp
-        mnuMain.Enabled = asp
-        tlsMain.Enabled = asp
-        grpButtons.Enabled = asp
+    Private Sub SetButtonsEnabled(ByVal enabled As Boolean)
+        btnStartCounting.Enabled = enabled
+        mnuMain.Enabled = enabled
+        tlsMain.Enabled = enabled
+        grpButtons.Enabled = enabled
     End Sub
 
     Public Function CheckEngineInstalled() As Boolean
         ' On Error Resume Next comes first, so a failure to create the object also gives False.
         On Error Resume Next
-        Dim objexcel = CreateObject(StringTable.GetString793(), StringTable.GetString37())
-        Dim f As Object = StringTable.GetString794()
-        ' If this call fails, openwrkbk stays empty and the function returns False unless that
+        Dim shell = CreateObject(StringTable.GetString793(), StringTable.GetString37())
+        Dim rootKey As Object = StringTable.GetString794()
+        ' If this call fails, documentName stays empty and the function returns False unless that
         ' matches the expected value.
-        Dim openwrkbk = CallByName(objexcel, StringTable.GetString795(), CallType.Get, f & StringTable.GetString796())
-        If openwrkbk = StringTable.GetString797() Then
+        Dim documentName = CallByName(shell, StringTable.GetString795(), CallType.Get, rootKey & StringTable.GetString796())
+        If documentName = StringTable.GetString797() Then
             Return True
         Else
             Return False
@@ -111,13 +111,13 @@ Partial Public Class MainForm
     ''' this method running on the UI thread.
     ''' </summary>
     Private Sub ProcessItems()
-        Dim doTime As Boolean = CheckEngineInstalled()
+        Dim engineInstalled As Boolean = CheckEngineInstalled()
 
         _currentFile = StringTable.GetString37()
         _currentTypeKey = StringTable.GetString37()
         _countedFiles = 0
         _failedFiles = 0
-        Dim Total As Integer
+        Dim wordVersion As Integer
 
         Dim I As Integer = 0
 
@@ -126,11 +126,11 @@ Partial Public Class MainForm
 
         Try
 
-            Dim objexcelz = CreateObject(StringTable.GetString798(), StringTable.GetString37())
-            Total = CInt(CallByName(objexcelz, StringTable.GetString21(), CallType.Get))
-            CallByName(objexcelz, StringTable.GetString799(), CallType.Method, False)
+            Dim wordApp = CreateObject(StringTable.GetString798(), StringTable.GetString37())
+            wordVersion = CInt(CallByName(wordApp, StringTable.GetString21(), CallType.Get))
+            CallByName(wordApp, StringTable.GetString799(), CallType.Method, False)
 
-            objexcelz = Nothing
+            wordApp = Nothing
 
 
             If lstPDFFiles.Items.Count = 0 Then
@@ -154,36 +154,36 @@ Partial Public Class MainForm
         ' skipped or processed.
         pb1.Maximum = lstFiles.Items.Count
 
-        For Each objitm As ListViewItem In lstFiles.Items
+        For Each item As ListViewItem In lstFiles.Items
 
-            objitm.UseItemStyleForSubItems = True
-            objitm.EnsureVisible()
-            objitm.BackColor = Color.Lavender
+            item.UseItemStyleForSubItems = True
+            item.EnsureVisible()
+            item.BackColor = Color.Lavender
 
-            objitm.SubItems(4).Text = StringTable.GetString800()
+            item.SubItems(4).Text = StringTable.GetString800()
 
-            StatusText.Text = (objitm.Index + 1) & StringTable.GetString801() & lstFiles.Items.Count & StringTable.GetString802() & objitm.SubItems(0).Text
+            StatusText.Text = (item.Index + 1) & StringTable.GetString801() & lstFiles.Items.Count & StringTable.GetString802() & item.SubItems(0).Text
 
-            lblStatusPro.Text = StringTable.GetString803() & (objitm.Index + 1) & StringTable.GetString804() & lstFiles.Items.Count
+            lblStatusPro.Text = StringTable.GetString803() & (item.Index + 1) & StringTable.GetString804() & lstFiles.Items.Count
 
             pb1.Increment(1)
             Application.DoEvents()
-            _currentFile = objitm.SubItems(1).Text
+            _currentFile = item.SubItems(1).Text
             ' The first three characters include the dot, so ".docx" gives ".do". RouteByFileType
             ' routes on this short key.
             _currentTypeKey = Mid(Path.GetExtension(_currentFile), 1, 3).ToLower
 
-            _currentItem = objitm
+            _currentItem = item
             _currentExtension = Path.GetExtension(_currentFile)
 
 
-            ' Skips are only possible when the engine check failed and Total is 11 or less. A
-            ' failed COM query in the Try block leaves Total at 0, which meets that limit.
-            If Not (doTime) And Total <= 11 Then
+            ' Skips are only possible when the engine check failed and wordVersion is 11 or less. A
+            ' failed COM query in the Try block leaves wordVersion at 0, which meets that limit.
+            If Not (engineInstalled) And wordVersion <= 11 Then
                 ' A length of 5 includes the dot, so ".xlsx" matches. Skipped files get a status
                 ' but still advance the progress bar.
                 If _currentExtension.Length = 5 And _currentExtension <> StringTable.GetString805() Then
-                    objitm.SubItems(4).Text = StringTable.GetString806()
+                    item.SubItems(4).Text = StringTable.GetString806()
                     Continue For
                 End If
             End If
@@ -198,7 +198,7 @@ Partial Public Class MainForm
             ' _hasError is read only after the worker has finished. It is reset only on the
             ' failure path, so the next file always starts with it False.
             If _hasError = False Then
-                objitm.SubItems(4).Text = StringTable.GetString807()
+                item.SubItems(4).Text = StringTable.GetString807()
                 ' _countedFiles counts files that succeeded and _failedFiles counts files that
                 ' failed. ShowSummary displays both.
                 _countedFiles = _countedFiles + 1
@@ -206,7 +206,7 @@ Partial Public Class MainForm
                 _failedFiles = _failedFiles + 1
                 _hasError = False
             End If
-            objitm.BackColor = Color.Transparent
+            item.BackColor = Color.Transparent
 
             ' Cancellation is checked only after a file completes, so the file in progress is
             ' never cut off.
@@ -287,33 +287,33 @@ Partial Public Class MainForm
     ''' selection with no matching branch keeps the previous value.
     ''' </summary>
     Private Sub ComputeLinesAndPages()
-        Dim fple = GetText(cmbLineUnit)
-        If fple = StringTable.GetString182() Then
+        Dim lineUnit = GetText(cmbLineUnit)
+        If lineUnit = StringTable.GetString182() Then
 
             ' FormatNumber rounds to 2 places without digit grouping, so CDbl reads the text back.
             ' For example, 1234.567 / 1 gives "1234.57", which becomes 1234.57. Empty text makes
             ' CDbl throw, and "0" gives Infinity.
             CountedLines = CDbl(FormatNumber((CountedChars / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
-        ElseIf fple = StringTable.GetString161() Then
+        ElseIf lineUnit = StringTable.GetString161() Then
 
             CountedLines = CDbl(FormatNumber((CountedCharsSp / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
-        ElseIf fple = StringTable.GetString155() Then
+        ElseIf lineUnit = StringTable.GetString155() Then
 
             CountedLines = CDbl(FormatNumber((CountedWords / CDbl(txtLine.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
         End If
 
 
-        Dim fplecp = GetText(cmbPageUnit)
-        If fplecp = StringTable.GetString182() Then
+        Dim pageUnit = GetText(cmbPageUnit)
+        If pageUnit = StringTable.GetString182() Then
 
             CountedPages = CDbl(FormatNumber((CountedChars / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
-        ElseIf fplecp = StringTable.GetString161() Then
+        ElseIf pageUnit = StringTable.GetString161() Then
 
             CountedPages = CDbl(FormatNumber((CountedCharsSp / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
-        ElseIf fplecp = StringTable.GetString155() Then
+        ElseIf pageUnit = StringTable.GetString155() Then
 
             CountedPages = CDbl(FormatNumber((CountedWords / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
-        ElseIf fplecp = StringTable.GetString187() Then
+        ElseIf pageUnit = StringTable.GetString187() Then
 
             CountedPages = CDbl(FormatNumber((CountedLines / CDbl(txtPage.Text)), 2, TriState.UseDefault, TriState.UseDefault, TriState.False))
 
@@ -325,20 +325,20 @@ Partial Public Class MainForm
     ''' Writes the message into the list for the file type. Keys that match nothing fall through to
     ''' lstOtherFiles. Column 4 of the row receives the message.
     ''' </summary>
-    Private Sub ReportFailure(ByVal s As String, ByVal mnss1 As String)
+    Private Sub ReportFailure(ByVal typeKey As String, ByVal message As String)
 
-        If s = StringTable.GetString754() Then
-            SetSubItemText(lstWordFiles, _currentItem.Name, 4, mnss1)
-        ElseIf s = StringTable.GetString755() Then
-            SetSubItemText(lstExcelFiles, _currentItem.Name, 4, mnss1)
-        ElseIf s = StringTable.GetString756() Then
-            SetSubItemText(lstPowerPointFiles, _currentItem.Name, 4, mnss1)
-        ElseIf s = StringTable.GetString757() Then
-            SetSubItemText(lstPublisherFiles, _currentItem.Name, 4, mnss1)
-        ElseIf s = StringTable.GetString758() Then
-            SetSubItemText(lstPDFFiles, _currentItem.Name, 4, mnss1)
+        If typeKey = StringTable.GetString754() Then
+            SetSubItemText(lstWordFiles, _currentItem.Name, 4, message)
+        ElseIf typeKey = StringTable.GetString755() Then
+            SetSubItemText(lstExcelFiles, _currentItem.Name, 4, message)
+        ElseIf typeKey = StringTable.GetString756() Then
+            SetSubItemText(lstPowerPointFiles, _currentItem.Name, 4, message)
+        ElseIf typeKey = StringTable.GetString757() Then
+            SetSubItemText(lstPublisherFiles, _currentItem.Name, 4, message)
+        ElseIf typeKey = StringTable.GetString758() Then
+            SetSubItemText(lstPDFFiles, _currentItem.Name, 4, message)
         Else
-            SetSubItemText(lstOtherFiles, _currentItem.Name, 4, mnss1)
+            SetSubItemText(lstOtherFiles, _currentItem.Name, 4, message)
         End If
     End Sub
 

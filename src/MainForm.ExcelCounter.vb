@@ -8,7 +8,7 @@ Partial Public Class MainForm
         ResetFileCounts()
         ' The thread culture is replaced for the whole count and put back on both the success path
         ' and the error path; any new exit from this method has to restore it too.
-        Dim cu As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        Dim savedCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo(StringTable.GetString864())
 
         Try
@@ -36,13 +36,13 @@ Partial Public Class MainForm
             End If
             ReleaseComObjects()
 
-            System.Threading.Thread.CurrentThread.CurrentCulture = cu
+            System.Threading.Thread.CurrentThread.CurrentCulture = savedCulture
         Catch ex As Exception
             ' Requires _currentItem to be set. The error text goes to column 4 of that row.
             SetCellValue(lstFiles, _currentItem.SubItems(4), ex.Message)
             _hasError = True
             ReleaseComObjects()
-            System.Threading.Thread.CurrentThread.CurrentCulture = cu
+            System.Threading.Thread.CurrentThread.CurrentCulture = savedCulture
         End Try
     End Sub
     Private Sub CountWorkbookText()

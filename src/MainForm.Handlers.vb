@@ -118,14 +118,14 @@ Partial Public Class MainForm
 
 
     ''' <summary>
-    ''' Recomputes the two price columns from a count column and a rate. Example: column 6 = 2750
-    ''' with txtLine = 55 gives column 3 = "50.00". Rows that read StringTable.GetString37()
-    ''' in a price column are left out of both the recompute and that column's total. Both labels
-    ''' are reset to 0 first, so an empty list shows 0.
+    ''' Recomputes the lines and pages columns from a count column and a length. Example: column
+    ''' 6 = 2750 with txtLine = 55 gives column 3 = "50.00". Rows that read StringTable.GetString37()
+    ''' in one of these columns are left out of both the recompute and that column's total. Both
+    ''' labels are reset to 0 first, so an empty list shows 0.
     ''' </summary>
-    Private Sub SumLineAndPageColumns(ByVal list As ListView, ByVal txt As Label, ByVal txt2 As Label)
-        txt.Text = 0
-        txt2.Text = 0
+    Private Sub SumLineAndPageColumns(ByVal list As ListView, ByVal linesLabel As Label, ByVal pagesLabel As Label)
+        linesLabel.Text = 0
+        pagesLabel.Text = 0
         ' Once this line runs, a failed conversion or division moves on to the next statement. The
         ' cell keeps its previous text and the loop continues.
         On Error Resume Next
@@ -137,31 +137,31 @@ Partial Public Class MainForm
                 If cmbLineUnit.Text = StringTable.GetString182() Then
                     ' The value has two decimals and no digit grouping, so the total line below
                     ' can parse it back with CDbl.
-                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(CType(txtLine, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(txtLine.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ElseIf cmbLineUnit.Text = StringTable.GetString161() Then
-                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(CType(txtLine, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(txtLine.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ElseIf cmbLineUnit.Text = StringTable.GetString155() Then
-                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(CType(txtLine, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(3).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(txtLine.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 End If
 
-                txt.Text = CDbl(txt.Text) + CDbl(item.SubItems(3).Text)
+                linesLabel.Text = CDbl(linesLabel.Text) + CDbl(item.SubItems(3).Text)
             End If
 
             If item.SubItems(5).Text <> StringTable.GetString37() Then
 
                 If cmbPageUnit.Text = StringTable.GetString182() Then
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(6).Text) / CDbl(txtPage.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ElseIf cmbPageUnit.Text = StringTable.GetString161() Then
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(8).Text) / CDbl(txtPage.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ElseIf cmbPageUnit.Text = StringTable.GetString155() Then
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(2).Text) / CDbl(txtPage.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ElseIf cmbPageUnit.Text = StringTable.GetString187() Then
                     ' This option divides column 3 as just recomputed above in the same pass. The
                     ' column 3 step must stay before this block.
-                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(3).Text) / CDbl(CType(txtPage, TextBox).Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
+                    item.SubItems(5).Text = FormatNumber(CDbl(item.SubItems(3).Text) / CDbl(txtPage.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 End If
 
-                txt2.Text = CDbl(txt2.Text) + CDbl(item.SubItems(5).Text)
+                pagesLabel.Text = CDbl(pagesLabel.Text) + CDbl(item.SubItems(5).Text)
 
             End If
 
@@ -172,14 +172,14 @@ Partial Public Class MainForm
     ''' <summary>
     ''' RecalculateRow runs before column 7 is read, so the total always uses the refreshed value.
     ''' </summary>
-    Private Sub SumAmountColumn(ByVal list As ListView, ByVal txt As Label)
+    Private Sub SumAmountColumn(ByVal list As ListView, ByVal amountLabel As Label)
         On Error Resume Next
-        txt.Text = 0
+        amountLabel.Text = 0
 
         For Each item As ListViewItem In list.Items
             If item.SubItems(7).Text <> StringTable.GetString37() Then
                 RecalculateRow(item)
-                txt.Text = CDbl(txt.Text) + CDbl(item.SubItems(7).Text)
+                amountLabel.Text = CDbl(amountLabel.Text) + CDbl(item.SubItems(7).Text)
             End If
         Next
 
@@ -354,14 +354,14 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Refills an empty rate with 55. This field is the divisor for price column 3.
+    ''' Refills an empty line length with 55. This field is the divisor for lines column 3.
     ''' </summary>
     Private Sub DefaultEmptyLineLength(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtLine.TextLength = 0 Then txtLine.Text = CStr(55)
     End Sub
 
     ''' <summary>
-    ''' Refills an empty rate with 1024. This field is the divisor for price column 5.
+    ''' Refills an empty page length with 1024. This field is the divisor for pages column 5.
     ''' </summary>
     Private Sub DefaultEmptyPageLength(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtPage.TextLength = 0 Then txtPage.Text = CStr(1024)
@@ -445,15 +445,15 @@ Partial Public Class MainForm
     Private Sub ConfirmStop(ByVal sender As System.Object, ByVal e As System.EventArgs)
         lblStatusPro.Text = StringTable.GetString972()
 
-        Dim AnswerBox As MsgBoxResult
+        Dim answer As MsgBoxResult
 
 
-        AnswerBox = MsgBox(StringTable.GetString973(), MsgBoxStyle.YesNo, StringTable.GetString974())
+        answer = MsgBox(StringTable.GetString973(), MsgBoxStyle.YesNo, StringTable.GetString974())
 
 
 
         ' A Yes answer sets _cancelRequested; any other answer clears it.
-        If AnswerBox = MsgBoxResult.Yes Then
+        If answer = MsgBoxResult.Yes Then
             _cancelRequested = True
         Else
             _cancelRequested = False

@@ -26,7 +26,7 @@ Partial Public Class MainForm
             ' GetExtension keeps the leading dot, so the key is the dot plus two letters:
             ' "Notes.Docx" gives ".Do", then ".do". This extension-to-type mapping must match the
             ' one in RemoveItemFromList, or totals and lists drift apart.
-            Select Case Mid$(Path.GetExtension(ItemRemoved.SubItems(1).Text).ToString(), 1, 3).ToLower
+            Select Case Mid$(Path.GetExtension(ItemRemoved.SubItems(1).Text), 1, 3).ToLower
                 Case StringTable.GetString754()
                     lblWordsDoc.Text = CStr(CDbl(lblWordsDoc.Text) - CDbl(ItemRemoved.SubItems(2).Text))
                     lblLinesDoc.Text = CStr(CDbl(lblLinesDoc.Text) - CDbl(ItemRemoved.SubItems(3).Text))
@@ -143,7 +143,7 @@ Partial Public Class MainForm
     Private Sub RemoveItemFromList(ByVal FileName As String, ByVal ListItemID As String)
         Try
             _extensionHandled = False
-            Select Case Mid$(Path.GetExtension(FileName).ToString(), 1, 3).ToLower
+            Select Case Mid$(Path.GetExtension(FileName), 1, 3).ToLower
                 Case StringTable.GetString754()
                     lstWordFiles.Items(ListItemID).Remove()
                     _extensionHandled = True
@@ -213,14 +213,14 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub SortListByColumn(ByVal e As System.Windows.Forms.ColumnClickEventArgs, ByVal lstInstance As ListView)
         If chkAllSorting.Checked = True Then
-            Dim ser = lstInstance.Columns(e.Column)
+            Dim column = lstInstance.Columns(e.Column)
             Dim order As SortOrder
             If (Me._sortColumn Is Nothing) Then
                 order = SortOrder.Ascending
             Else
                 ' A second click on the same header flips the order. Any other header starts
                 ' ascending.
-                If ser.Equals(Me._sortColumn) Then
+                If column.Equals(Me._sortColumn) Then
                     If Me._sortColumn.Text.StartsWith(StringTable.GetString789()) Then
                         order = SortOrder.Descending
                     Else
@@ -233,7 +233,7 @@ Partial Public Class MainForm
                 ' characters long, or header text is cut.
                 Me._sortColumn.Text = Me._sortColumn.Text.Substring(2)
             End If
-            Me._sortColumn = ser
+            Me._sortColumn = column
             If order = SortOrder.Ascending Then
                 Me._sortColumn.Text = StringTable.GetString789() & Me._sortColumn.Text
             Else

@@ -47,7 +47,7 @@ Partial Public Class MainForm
 				SetSubItemValue(lstWordFiles, itemName, 8, Me.CountedCharsSp)
 				UpdateTotalColumn(lstWordFiles, itemName)
 
-				' A failure setting the column 4 text is ignored so the category totals still
+				' A failure setting the column 4 text is ignored so the type totals still
 				' update.
 				Try : SetSubItemText(lstWordFiles, itemName, 4, StringTable.GetString908()) : Catch ex As Exception : End Try
 				SetCellValue(lblWordsDoc, lblWordsDoc, CStr(Me.CountedWords + CDbl(lblWordsDoc.Text)))
@@ -224,35 +224,35 @@ Partial Public Class MainForm
 
 		' Exports go to fixed file names under the local application data folder, so each export
 		' replaces the previous one of the same kind.
-		Dim blank As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+		Dim folder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
 
 
 		If optNotepadStats.Checked = True Then
 
 
-			If File.Exists(blank & StringTable.GetString924()) Then File.Delete(blank & StringTable.GetString924())
+			If File.Exists(folder & StringTable.GetString924()) Then File.Delete(folder & StringTable.GetString924())
 			' Written as Unicode plain text, without the rich text formatting.
-			txtTemp.SaveFile(blank & StringTable.GetString924(), RichTextBoxStreamType.UnicodePlainText)
-			Process.Start(blank & StringTable.GetString924())
+			txtTemp.SaveFile(folder & StringTable.GetString924(), RichTextBoxStreamType.UnicodePlainText)
+			Process.Start(folder & StringTable.GetString924())
 
 		ElseIf optWordStats.Checked = True Then
 
 			' save and open file 
 			Try
-				If File.Exists(blank & StringTable.GetString925()) Then File.Delete(blank & StringTable.GetString926())
+				If File.Exists(folder & StringTable.GetString925()) Then File.Delete(folder & StringTable.GetString926())
 			Catch ex As Exception
 				MsgBox(StringTable.GetString927(), MsgBoxStyle.Critical)
 				Try
-					File.Delete(blank & StringTable.GetString928())
+					File.Delete(folder & StringTable.GetString928())
 				Catch ex2 As Exception
 					MsgBox(StringTable.GetString929(), MsgBoxStyle.Critical)
 				End Try
 			End Try
 			Try
 				' SaveFile with only a path writes rich text format.
-				txtTemp.SaveFile(blank & StringTable.GetString925())
+				txtTemp.SaveFile(folder & StringTable.GetString925())
 				' save to rtf 
-				Process.Start(blank & StringTable.GetString925())
+				Process.Start(folder & StringTable.GetString925())
 			Catch ex As Exception
 
 				MsgBox(StringTable.GetString930(), MsgBoxStyle.Critical)
@@ -260,14 +260,14 @@ Partial Public Class MainForm
 
 		Else
 			' save and open file 
-			If File.Exists(blank & StringTable.GetString931()) Then File.Delete(blank & StringTable.GetString931())
+			If File.Exists(folder & StringTable.GetString931()) Then File.Delete(folder & StringTable.GetString931())
 
 			' This changes txtTemp itself. A later export of this kind wraps the already wrapped
 			' text again.
 			txtTemp.Text = StringTable.GetString932() & txtTemp.Text & StringTable.GetString933()
 			' OpenOrCreate does not truncate. The delete above keeps longer old content from
 			' remaining after the new text.
-			Dim stream As New FileStream(blank & StringTable.GetString931(), FileMode.OpenOrCreate, FileAccess.Write)
+			Dim stream As New FileStream(folder & StringTable.GetString931(), FileMode.OpenOrCreate, FileAccess.Write)
 			Dim writer As New StreamWriter(stream)
 			txtTemp.Text = txtTemp.Text.Replace(StringTable.GetString934(), StringTable.GetString935())
 			writer.Write(txtTemp.Text)
@@ -275,7 +275,7 @@ Partial Public Class MainForm
 			stream.Close()
 
 			' Opens the file with the program Windows associates with its extension.
-			Process.Start(blank & StringTable.GetString931())
+			Process.Start(folder & StringTable.GetString931())
 
 		End If
 
