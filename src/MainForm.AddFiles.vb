@@ -176,7 +176,7 @@ Partial Public Class MainForm
         End If
 
         'Do all the GUI changes to Tinker with the GUI
-        StatusText.Text = StringTable.GetString764()
+        statusText.Text = StringTable.GetString764()
         lblStatusPro.Text = StringTable.GetString765()
         panelOtp.Visible = False
         panelFileProcessing.Left = Me.Width / 2 - 125 : panelFileProcessing.Top = Me.Height / 2 - 125 : panelFileProcessing.BringToFront() : panelFileProcessing.Visible = True
@@ -195,7 +195,7 @@ Partial Public Class MainForm
         panelFileProcessing.Visible = False
 
         'Tinkering done with the GUI
-        StatusText.Text = StringTable.GetString766()
+        statusText.Text = StringTable.GetString766()
         lstFiles.EndUpdate()
         SetButtonsEnabled(True)
         ' Runs only after the buttons are enabled again.
@@ -251,7 +251,7 @@ Partial Public Class MainForm
         panelSearchDir.Visible = False
 
         'Tinkering done with the GUI
-        StatusText.Text = StringTable.GetString764()
+        statusText.Text = StringTable.GetString764()
         lblStatusPro.Text = StringTable.GetString765()
         panelOtp.Visible = False
 
@@ -383,7 +383,7 @@ Partial Public Class MainForm
             lstFiles.EndUpdate()
             SetButtonsEnabled(True)
             panelFileProcessing.Visible = False
-            StatusText.Text = StringTable.GetString465()
+            statusText.Text = StringTable.GetString465()
             Return
         End If
 
@@ -391,7 +391,7 @@ Partial Public Class MainForm
         panelFileProcessing.Visible = False
 
         'Tinkering done with the GUI
-        StatusText.Text = StringTable.GetString465()
+        statusText.Text = StringTable.GetString465()
         lstFiles.EndUpdate()
         SetButtonsEnabled(True)
         ' StartCounting is only offered when something was loaded.

@@ -1,8 +1,6 @@
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-#Region "Event Methods"
-
     Friend WithEvents columnHeader40 As System.Windows.Forms.ColumnHeader
     Friend WithEvents columnHeader41 As System.Windows.Forms.ColumnHeader
     Friend WithEvents columnHeader42 As System.Windows.Forms.ColumnHeader
@@ -56,11 +54,8 @@ Partial Public Class MainForm
     Friend WithEvents label23 As System.Windows.Forms.Label
     Friend WithEvents label24 As System.Windows.Forms.Label
     Friend WithEvents panel30 As System.Windows.Forms.Panel
-#End Region
 
-#Region "Properties"
 
-#Region "Word Options"
 
     ''' <summary>
     ''' The spreadsheet set ends with lblAmountXls and lblFilesXls, and its character label is
@@ -79,9 +74,5 @@ Partial Public Class MainForm
     Friend WithEvents label10 As System.Windows.Forms.Label
     Friend WithEvents lblAmountXls As System.Windows.Forms.Label
     Friend WithEvents lblFilesXls As System.Windows.Forms.Label
-#End Region
-
-#End Region
-
 
 End Class

@@ -162,7 +162,7 @@ Partial Public Class MainForm
 
             item.SubItems(4).Text = StringTable.GetString800()
 
-            StatusText.Text = (item.Index + 1) & StringTable.GetString801() & lstFiles.Items.Count & StringTable.GetString802() & item.SubItems(0).Text
+            statusText.Text = (item.Index + 1) & StringTable.GetString801() & lstFiles.Items.Count & StringTable.GetString802() & item.SubItems(0).Text
 
             lblStatusPro.Text = StringTable.GetString803() & (item.Index + 1) & StringTable.GetString804() & lstFiles.Items.Count
 
@@ -222,7 +222,7 @@ Partial Public Class MainForm
         cmdRefreshReport.Enabled = True
         btnOpenCleaner.Enabled = True
         pb1.Visible = False
-        StatusText.Text = StringTable.GetString808()
+        statusText.Text = StringTable.GetString808()
         ShowSummary()
         tabMain.Enabled = True
         cmdRefreshAmount.Enabled = True

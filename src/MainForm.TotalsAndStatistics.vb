@@ -4,7 +4,6 @@ Imports Automation
 Partial Public Class MainForm
 	Inherits Form
 
-	'Set variables
 	''' <summary>
 	''' Adds the current count fields to the current row, to the overall total labels and to one
 	''' file type's list and totals. Each call adds again, so running it twice for one row
