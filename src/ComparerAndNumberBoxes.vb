@@ -72,7 +72,7 @@ Public Class NumericTextBox
         Me.ReadOnly = False
     End Sub
     Private Sub NumericTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown, Me.KeyDown
-        If e.KeyValue = 45 Then e.Handled = True
+        If e.KeyValue = Keys.Insert Then e.Handled = True
     End Sub
     Private Sub NumericTextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress, Me.KeyPress
         Dim chr As Integer = Convert.ToInt32(e.KeyChar)
@@ -95,7 +95,7 @@ Friend Class DecimalTextBox
         Me.ReadOnly = False
     End Sub
     Private Sub DecimalTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown, Me.KeyDown
-        If e.KeyValue = 45 Then e.Handled = True
+        If e.KeyValue = Keys.Insert Then e.Handled = True
     End Sub
     Private Sub DecimalTextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress, Me.KeyPress
         Dim chr As Integer = Convert.ToInt32(e.KeyChar)

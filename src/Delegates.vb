@@ -3,10 +3,10 @@
 ''' loading worker. Each one has the signature of the MainForm method that it wraps.
 ''' </summary>
 
-' SetItemFields (MainForm.AddFiles.vb): adds a row (key, text, image) to a list.
+' AddListItem (MainForm.AddFiles.vb): adds a row (key, text, image) to a list.
 Public Delegate Sub ItemUpdateHandler(ByVal target As Object, ByVal imageIndex As Integer, ByVal text As String, ByVal key As String)
 
-' SetItemField (MainForm.AddFiles.vb): adds one sub-item to row index of a list.
+' AddSubItem (MainForm.AddFiles.vb): adds one sub-item to row index of a list.
 Public Delegate Sub ItemTextHandler(ByVal target As Object, ByVal index As Integer, ByVal text As String)
 
 ' GetText (MainForm.PublisherPdfCounters.vb): reads the Text of a control.

@@ -8,23 +8,23 @@ Partial Public Class MainForm
 
     Private Sub AddFileEntries(ByVal list As ListView, ByVal fileName As String, ByVal filePath As String, ByVal imageIndex As Integer)
         ' Every entry goes into lstFiles as well as its type list.
-        SetItemFields(lstFiles, imageIndex, fileName, filePath)
+        AddListItem(lstFiles, imageIndex, fileName, filePath)
         ' Read before the row is added, so it is the new row's index. For example, 3 existing rows
         ' gives index 3.
         Dim itemIndex As Integer = list.Items.Count
-        SetItemFields(list, imageIndex, fileName, filePath)
+        AddListItem(list, imageIndex, fileName, filePath)
 
         'fill the name column with filepath for later handling
-        SetItemField(list, itemIndex, filePath)
+        AddSubItem(list, itemIndex, filePath)
         'fill the remaining columns
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
-        SetItemField(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
+        AddSubItem(list, itemIndex, StringTable.GetString37())
     End Sub
 
     Private Sub LoadFiles()
@@ -107,17 +107,17 @@ Partial Public Class MainForm
                     End If
 
                     'fill the name column with filepath for later handling
-                    SetItemField(lstFiles, itemIndex, strFilePath)
+                    AddSubItem(lstFiles, itemIndex, strFilePath)
 
                     'fill the remaining columns
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
-                    SetItemField(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
+                    AddSubItem(lstFiles, itemIndex, StringTable.GetString37())
                     ' Advances only when a row was added, keeping it aligned with lstFiles.
                     itemIndex += 1
                 End If
@@ -131,12 +131,12 @@ Partial Public Class MainForm
     ''' is true, Me.Invoke runs this method again on the form's thread, and the caller waits for it
     ''' to finish.
     ''' </summary>
-    Private Sub SetItemFields(ByVal target As Object, ByVal imageIndex As Integer, ByVal text As String, ByVal key As String)
+    Private Sub AddListItem(ByVal target As Object, ByVal imageIndex As Integer, ByVal text As String, ByVal key As String)
 
         'If the Control requires a invoke then it wil use the Invoke method. (from the Form)
         If CBool(CallByName(target, StringTable.GetString759(), CallType.Get)) Then
 
-            Dim handler = New ItemUpdateHandler(AddressOf SetItemFields)
+            Dim handler = New ItemUpdateHandler(AddressOf AddListItem)
             Me.Invoke(handler, New Object() {target, imageIndex, text, key})
 
         Else 'Dirrect Access (Invoke not required)
@@ -147,10 +147,10 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub SetItemField(ByVal target As Object, ByVal index As Integer, ByVal text As String)
+    Private Sub AddSubItem(ByVal target As Object, ByVal index As Integer, ByVal text As String)
         'If the Control requires a invoke then it wil use the Invoke method. (from the Form)
         If CBool(CallByName(target, StringTable.GetString759(), CallType.Get)) Then
-            Dim handler = New ItemTextHandler(AddressOf SetItemField)
+            Dim handler = New ItemTextHandler(AddressOf AddSubItem)
             Me.Invoke(handler, New Object() {target, index, text})
         Else 'Dirrect Access (Invoke not required)
             ' index must name an existing row of target.
@@ -404,7 +404,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnLoadWorkerDoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-        ' Runs on the worker thread, which is why SetItemFields and SetItemField can take the
+        ' Runs on the worker thread, which is why AddListItem and AddSubItem can take the
         ' Invoke branch.
         LoadFiles()
 

@@ -194,7 +194,7 @@ Partial Public Class MainForm
 		ShowReportPanel()
 	End Sub
 
-	Private Sub FillSummary(ByVal firstValue As String, ByVal secondValue As String, ByVal thirdValue As String, ByVal fourthValue As String, ByVal fifthValue As String, ByVal sixthValue As String, ByVal baseAmount As String)
+	Private Sub FillSummary(ByVal files As String, ByVal words As String, ByVal chars As String, ByVal charsSp As String, ByVal lines As String, ByVal pages As String, ByVal baseAmount As String)
 
 		Try
 
@@ -207,7 +207,7 @@ Partial Public Class MainForm
 			Dim deductedAmount As Double = CDbl(baseAmount) * (CDbl(txtFinalDiscount.Text) / 100)
 			' This assignment comes after every conversion, so bad input leaves the previous
 			' summary in txtTemp.
-			txtTemp.Text = StringTable.GetString911() & firstValue & StringTable.GetString912() & secondValue & StringTable.GetString913() & thirdValue & StringTable.GetString914() & fourthValue & StringTable.GetString915() & fifthValue & StringTable.GetString916() & sixthValue & StringTable.GetString917() & baseAmount & StringTable.GetString918() & txtFinalTax.Text & StringTable.GetString919() & CStr(addedAmount) & StringTable.GetString920() & CStr(CDbl(baseAmount) + addedAmount) & StringTable.GetString921() & txtFinalDiscount.Text & StringTable.GetString919() & CStr(deductedAmount) & StringTable.GetString922() & CStr(CDbl(baseAmount) + addedAmount - deductedAmount)
+			txtTemp.Text = StringTable.GetString911() & files & StringTable.GetString912() & words & StringTable.GetString913() & chars & StringTable.GetString914() & charsSp & StringTable.GetString915() & lines & StringTable.GetString916() & pages & StringTable.GetString917() & baseAmount & StringTable.GetString918() & txtFinalTax.Text & StringTable.GetString919() & CStr(addedAmount) & StringTable.GetString920() & CStr(CDbl(baseAmount) + addedAmount) & StringTable.GetString921() & txtFinalDiscount.Text & StringTable.GetString919() & CStr(deductedAmount) & StringTable.GetString922() & CStr(CDbl(baseAmount) + addedAmount - deductedAmount)
 
 
 		Catch ex As Exception
