@@ -151,10 +151,7 @@ Namespace Stubs.Excel
             For Each sheet In Sheets.List
                 lines.AddRange(sheet.Lines())
             Next
-            Dim first = _reportPath Is Nothing
-            If first Then _reportPath = Path.Combine(Path.GetTempPath(), "excel-report-" & Guid.NewGuid().ToString("N") & ".txt")
-            File.WriteAllLines(_reportPath, lines)
-            If first Then Console.WriteLine("Excel stand-in: report written to " & _reportPath)
+            ReportFile.Write(_reportPath, "Excel", lines)
         End Sub
 
         Friend Sub Read(fileName As String)

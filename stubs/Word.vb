@@ -130,10 +130,7 @@ Namespace Stubs.Word
             For Each table In TableList
                 lines.AddRange(table.Lines())
             Next
-            Dim first = _reportPath Is Nothing
-            If first Then _reportPath = Path.Combine(Path.GetTempPath(), "word-report-" & Guid.NewGuid().ToString("N") & ".txt")
-            File.WriteAllLines(_reportPath, lines)
-            If first Then Console.WriteLine("Word stand-in: report written to " & _reportPath)
+            ReportFile.Write(_reportPath, "Word", lines)
         End Sub
 
         Friend Sub Read(fileName As String)
